@@ -1,0 +1,84 @@
+Namespace Password
+Public Class Encryption
+
+    Private TextToEncrypt_Priv As String
+    Private TextToDecrypt_Priv As String
+
+#Region "Properties"
+
+    Public Property TextToEncrypt() As String
+        Get
+            Return TextToEncrypt_Priv
+        End Get
+        Set(ByVal value As String)
+            TextToEncrypt_Priv = value
+        End Set
+    End Property
+    Public Property TextToDecrypt() As String
+        '******IMPORTANT********
+        'this class is not complete, it does NOT work to Encrypt or Decrypt with this logic
+        '******IMPORTANT********
+        Get
+            Return TextToDecrypt_Priv
+        End Get
+        Set(ByVal value As String)
+            TextToDecrypt_Priv = value
+        End Set
+    End Property
+
+#End Region
+
+#Region "Methods"
+
+    Public Function Encrypt() As String
+
+        Dim MyTextBytes() As Byte, i As Integer, s As String
+        Dim ByteReturn() As Char
+
+        Dim chars() As Char = TextToEncrypt_Priv.ToCharArray
+
+
+        ReDim MyTextBytes(chars.Length - 1)
+        ReDim ByteReturn(chars.Length - 1)
+        s = ""
+
+        If chars.Length > 0 Then
+
+            For i = 0 To chars.Length - 1
+                MyTextBytes(i) = CByte(AscW(chars(chars.Length - 1 - i)) + i)
+                ByteReturn(i) = ChrW(MyTextBytes(i))
+                s = s & ByteReturn(i)
+            Next i
+
+        End If
+
+        Return s
+    End Function
+
+    Public Function Decrypt() As String
+        Dim MyTextBytes() As Byte, ByteReturn() As Char
+        Dim len As Integer, i As Integer, s As String
+
+        Dim chars As Char() = CType(Trim(New String(TextToDecrypt_Priv.ToCharArray)), Char())
+
+        ReDim MyTextBytes(chars.Length - 1)
+        ReDim ByteReturn(chars.Length - 1)
+        s = ""
+
+        If chars.Length > 0 Then
+
+            len = chars.Length - 1
+            For i = 0 To chars.Length - 1
+
+                MyTextBytes(i) = CByte(AscW(chars((chars.Length - 1) - i)) - len)
+                ByteReturn(i) = ChrW(MyTextBytes(i))
+                s = s & ByteReturn(i)
+                len = len - 1
+            Next i
+
+        End If
+        Return s
+    End Function
+#End Region
+End Class
+End Namespace
