@@ -23,7 +23,7 @@ Public Class DBUserAccountDisplay
         Dim iListCount As Integer = 0
         Dim iInsertCount As Integer = 0
         Dim iUpdateCount As Integer = 0
-        Dim objDBUserAccount As New DBUserAccount
+        Dim objDBUserAccount As New JobStart_BAL.DBUserAccount
         Dim objDBAccountPassword As New Security.Encyrption
 
 
@@ -98,7 +98,7 @@ Public Class DBUserAccountDisplay
         Dim iInsertCount As Integer = 0
         Dim iUpdateCount As Integer = 0
         Dim iListCount As Integer = 0
-        Dim objDBUserAccount As New DBUserAccount
+        Dim objDBUserAccount As New JobStart_BAL.DBUserAccount
         Dim objDBAccountPassword As New Security.Encyrption
 
 

@@ -188,10 +188,10 @@ Public Class FTPServer
     Private Sub FTPServer_DataChanged(ByVal sender As Object, ByVal e As JobStart_BAL.JobStart.BLC.DataChangedEventsArgs) Handles Me.DataChanged
 
         Select Case e.Change
-            Case DataChangedEventsArgs.ChangeType.Insert
+            Case DataChangedEventsArgs.ChangeType.Inserted
                 If Not FTPServerList Is Nothing Then FTPServerList.Add(e.BE)
-            Case DataChangedEventsArgs.ChangeType.Update
-            Case DataChangedEventsArgs.ChangeType.Delete
+            Case DataChangedEventsArgs.ChangeType.Updated
+            Case DataChangedEventsArgs.ChangeType.Deleted
                 FTPServerList.Remove(e.BE)
         End Select
         dgvFTPServer.Refresh()

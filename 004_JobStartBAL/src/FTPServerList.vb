@@ -18,7 +18,7 @@ Public Class FTPServerList
     ''' Only DataChanged events from the FTPServer held in this field are forwarded. Adding an item
     ''' to the list does not hook up its events.
     ''' </summary>
-    Private WithEvents _FtpServer As JobStart_BAL.FTPServer
+    Private WithEvents _FtpServer As FTPServer
     Protected Const k_KEY As String = "K"
     Public Event ListChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ListChangedEventArgs) Implements System.ComponentModel.IBindingList.ListChanged
     ''' <summary>
@@ -240,7 +240,7 @@ Public Class FTPServerList
     ''' <param name="ID">This ID found in the list</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property Item(ByVal ID As String) As JobStart_BAL.FTPServer
+    Public ReadOnly Property Item(ByVal ID As String) As FTPServer
         Get
             ' This looks up by key, not by position. An ID not in the list makes the Collection
             ' throw.

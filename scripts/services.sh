@@ -1,0 +1,17 @@
+# Sourced by scripts/test.sh and scripts/start.sh: installs what is missing from Debian's packages
+# and starts what the program and its tests need. Safe to run again; running services are kept.
+top=$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)
+
+packages="mono-devel libmono-system-windows-forms4.0-cil libgdiplus xvfb xauth"
+missing=$(for p in $packages; do dpkg -s "$p" >/dev/null 2>&1 || echo "$p"; done)
+if [ -n "$missing" ]; then
+    apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq --no-install-recommends $missing >/dev/null
+fi
+
+# A display for Windows Forms: the caller's, else a virtual one.
+if [ -z "${DISPLAY:-}" ]; then
+    export DISPLAY=:99
+    pgrep -f "Xvfb :99" >/dev/null || { Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 1; }
+fi
+# Lets the program's paths with backslashes work under Mono.
+export MONO_IOMAP=all
