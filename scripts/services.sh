@@ -2,7 +2,7 @@
 # and starts what the program and its tests need. Safe to run again; running services are kept.
 top=$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)
 
-packages="mono-devel libmono-system-windows-forms4.0-cil libgdiplus xvfb xauth"
+packages="mono-devel libmono-system-windows-forms4.0-cil libgdiplus xvfb xauth ftp python3-pyftpdlib"
 missing=$(for p in $packages; do dpkg -s "$p" >/dev/null 2>&1 || echo "$p"; done)
 if [ -n "$missing" ]; then
     apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq --no-install-recommends $missing >/dev/null
@@ -15,3 +15,13 @@ if [ -z "${DISPLAY:-}" ]; then
 fi
 # Lets the program's paths with backslashes work under Mono.
 export MONO_IOMAP=all
+
+# FTP server for the FTP classes: Debian's pyftpdlib on 127.0.0.1:2121, one user, root $FTP_ROOT.
+export FTP_ROOT=${FTP_ROOT:-/tmp/jobstart-ftp}
+mkdir -p "$FTP_ROOT/transfer"
+if ! pgrep -f "pyftpdlib -i 127.0.0.1 -p 2121" >/dev/null; then
+    /usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p 2121 -w -d "$FTP_ROOT" -u ftpuser -P 'ftp#pass1' >/dev/null 2>&1 &
+    sleep 1
+fi
+# The stand-in for Windows' ftp.exe comes ahead of Debian's ftp on PATH.
+export PATH="$top/stubs/ftp:$PATH"
