@@ -90,7 +90,7 @@ Public Class FTPWeb
             'you MUST prefix your FTP address with: ftp://ftp address/folder...
             'if you do not fully specify a fully qualified path the FtpWebRequest will HANG your application
             '*****IMPORTANT*****
-            ftpReq = CType(WebRequest.Create("ftp://ftphost1.example/transfer/WebFtpTest.txt"), FtpWebRequest)
+            ftpReq = CType(WebRequest.Create("ftp://" + FTPServerName + ftpFullWebPath + "/" + sFTPFileName(iX)), FtpWebRequest)
             '*****IMPORTANT*****
             'you can only PUT or GET a SINGLE file using this logic if you want to put or get more than one file you MUST call this method
             'each request must be for a single file
@@ -108,6 +108,14 @@ Public Class FTPWeb
             'fStream = File.OpenRead(ClientFileName) is WRONG
             'fStream = File.OpenRead(This machine cddrive:" + \ClientFileName") is correct
             '*****IMPORTANT*****
+            If GetOrPut <> "put" Then
+                ftpResponse = CType(ftpReq.GetResponse(), FtpWebResponse)
+                fStream = File.Create(ClientPathFileName(iX))
+                ftpResponse.GetResponseStream().CopyTo(fStream)
+                fStream.Close()
+                ftpResponse.Close()
+                Continue For
+            End If
             fStream = File.OpenRead(ClientPathFileName(iX))
             Dim myContent(CInt(fStream.Length)) As Byte
             fStream.Read(myContent, 0, CInt(fStream.Length))
