@@ -2,7 +2,7 @@
 # and starts what the program and its tests need. Safe to run again; running services are kept.
 top=$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)
 
-packages="mono-devel libmono-system-windows-forms4.0-cil libgdiplus xvfb xauth ftp python3-pyftpdlib"
+packages="mono-devel libmono-system-windows-forms4.0-cil libgdiplus xvfb xauth ftp python3-pyftpdlib mariadb-server"
 missing=$(for p in $packages; do dpkg -s "$p" >/dev/null 2>&1 || echo "$p"; done)
 if [ -n "$missing" ]; then
     apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq --no-install-recommends $missing >/dev/null
@@ -13,6 +13,16 @@ if [ -z "${DISPLAY:-}" ]; then
     export DISPLAY=:99
     pgrep -f "Xvfb :99" >/dev/null || { Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 1; }
 fi
+# The Job Start database: MariaDB on this machine, database and user jobstart, loaded afresh from
+# the schema and seed files.
+pgrep -x mariadbd >/dev/null || service mariadb start >/dev/null
+mariadb -e "CREATE DATABASE IF NOT EXISTS jobstart;
+    CREATE USER IF NOT EXISTS 'jobstart'@'localhost' IDENTIFIED BY 'jobstart';
+    CREATE USER IF NOT EXISTS 'jobstart'@'127.0.0.1' IDENTIFIED BY 'jobstart';
+    GRANT ALL ON jobstart.* TO 'jobstart'@'localhost';
+    GRANT ALL ON jobstart.* TO 'jobstart'@'127.0.0.1';"
+cat "$top/001_DatabaseDAL/sql/JobStart.sql" "$top/001_DatabaseDAL/sql/JobStartSeed.sql" | mariadb jobstart
+
 # Lets the program's paths with backslashes work under Mono.
 export MONO_IOMAP=all
 
