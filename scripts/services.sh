@@ -23,6 +23,12 @@ mariadb -e "CREATE DATABASE IF NOT EXISTS jobstart;
     GRANT ALL ON jobstart.* TO 'jobstart'@'127.0.0.1';"
 cat "$top/001_DatabaseDAL/sql/JobStart.sql" "$top/001_DatabaseDAL/sql/JobStartSeed.sql" | mariadb jobstart
 
+# The SQL Server Agent stand-in on 127.0.0.1:14330 (the seeded server name), started afresh.
+dotnet build -nologo -v q "$top/stubs/SqlAgent/SqlAgent.vbproj" >/dev/null
+pkill -f "SqlAgent.exe 14330" || true
+mono "$top/stubs/SqlAgent/bin/Debug/net48/SqlAgent.exe" 14330 "$top/stubs/SqlAgent/agent.txt" >/dev/null 2>&1 &
+for i in $(seq 50); do (echo > /dev/tcp/127.0.0.1/14330) 2>/dev/null && break; sleep 0.2; done
+
 # Lets the program's paths with backslashes work under Mono.
 export MONO_IOMAP=all
 
