@@ -1,0 +1,86 @@
+Imports Microsoft.Win32
+
+''' <summary>
+''' Running a job from the main form through SQLJobClass against the SQL Server Agent stand-in,
+''' whose jobs and logins match the seeded accounts.
+''' </summary>
+Public Class RunJobTests
+
+    ''' <summary>
+    ''' Picks the seeded account's row and presses Run, as a user does.
+    ''' </summary>
+    Private Shared Sub Run(ByVal form As JobStart.MainForm, ByVal accountId As Integer)
+        For Each row As DataGridViewRow In form.dgvAccounts.Rows
+            If CType(row.DataBoundItem, JobStart_BAL.DBUserAccountDisplay).DBUserAccountID = accountId Then
+                form.dgvAccounts.CurrentCell = row.Cells(0)
+            End If
+        Next
+        form.btnRun.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' Lets the form's timers tick until the run ends or the time is up.
+    ''' </summary>
+    Private Shared Sub WaitForRun(ByVal form As JobStart.MainForm, ByVal seconds As Integer)
+        Dim until As Date = Now.AddSeconds(seconds)
+        While form.SQLJob.CheckAtInterval.Enabled AndAlso Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
+    <Fact>
+    Public Sub RunSucceedsAndKeepsTheDuration()
+        ' A short duration kept from an earlier run: the first check comes after 2 + 2 seconds.
+        Registry.CurrentUser.CreateSubKey("Software\QuavoRia\Job Start\NightlyLoad").SetValue("SqlJobDuration", "000002")
+        Dim statuses As New List(Of Short)
+        Using form As New JobStart.MainForm, boxes As New MessageBoxes
+            AddHandler form.SQLJob.SuccessStatus, Sub(status) statuses.Add(status)
+            form.Show()
+            Run(form, 1)
+            Assert.True(form.SQLJob.CheckAtInterval.Enabled)
+            Assert.Equal(4000, form.SQLJob.CheckAtInterval.Interval)
+            WaitForRun(form, 20)
+            Assert.Equal(1S, statuses.Last())
+            Assert.Equal("The job succeeded.", form.lblStatus.Text)
+            Assert.True(form.prgRun.Value > 1)
+            Assert.Empty(boxes.Titles)
+        End Using
+        Assert.Equal("000003", Registry.CurrentUser.OpenSubKey("Software\QuavoRia\Job Start\NightlyLoad").GetValue("SqlJobDuration"))
+    End Sub
+
+    <Fact>
+    Public Sub FailedRunIsReported()
+        Registry.CurrentUser.CreateSubKey("Software\QuavoRia\Job Start\FailingLoad").SetValue("SqlJobDuration", "000002")
+        Using form As New JobStart.MainForm, boxes As New MessageBoxes
+            form.Show()
+            Run(form, 2)
+            WaitForRun(form, 20)
+            Assert.Equal("The job failed.", form.lblStatus.Text)
+            Assert.Empty(boxes.Titles)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RunningJobUnknownJobAndWrongPasswordAreRefused()
+        Using form As New JobStart.MainForm, boxes As New MessageBoxes
+            form.Show()
+            Run(form, 3)
+            Assert.True(form.SQLJob.CheckAtInterval.Enabled)
+            ' The job runs for 30 seconds: a second start finds it running.
+            Run(form, 3)
+            Assert.Equal({"LongReport", "Job has not been scheduled to run."}, boxes.Titles)
+            form.SQLJob.CheckAtInterval.Stop()
+            form.SQLJob.ProgBar.Stop()
+
+            ' Account 5's job is unknown to the server, account 4's password is refused.
+            Run(form, 5)
+            Assert.Equal("RetiredJob was not started.", form.lblStatus.Text)
+            Run(form, 4)
+            Assert.Equal("NightlyLoad was not started.", form.lblStatus.Text)
+            Assert.Equal(4, boxes.Titles.Count)
+            Assert.Equal(Cursors.Default, form.Cursor)
+        End Using
+    End Sub
+
+End Class
