@@ -3,6 +3,16 @@ Public Class DBUserAccount
     Public DBUserAccountList As New JobStart_BAL.DBUserAccountList
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInsert.Click
         DialogResult = Windows.Forms.DialogResult.OK
+        dbuserAccount.DBUserAccountID = CInt(Val(cboDBUserAccount.Text))
+        dbuserAccount.JobId = CInt(Val(ComboBox1.Text))
+        dbuserAccount.ServerId = CInt(Val(ComboBox2.Text))
+        dbuserAccount.DatabaseId = CInt(Val(ComboBox3.Text))
+        dbuserAccount.DBAccountName = txtDBAccountName.Text
+        Dim Password As New BusAppsClasses.Security.Encyrption With {.TextToEncrypt = TextBox2.Text}
+        dbuserAccount.Security_1 = Password.Encrypt
+        dbuserAccount.Security_2 = Password.Key.Key
+        dbuserAccount.Security_3 = Password.Key.IV
+        dbuserAccount.Security_4 = dbuserAccount.Security_1.Length
         dbuserAccount.Save(Nothing)
         Me.Close()
     End Sub

@@ -50,7 +50,6 @@ Public Class DUD
 	Public Sub New()
 		Dim cmdLoad As System.Data.Common.DbCommand
 		Dim db As Microsoft.Practices.EnterpriseLibrary.Data.Database
-		Dim DBUserAccountDisplay As JobStart_BAL.DBUserAccountDisplay
 		Dim dr As System.Data.IDataReader
         Dim oDUDList As DUDList
 
@@ -75,11 +74,8 @@ Public Class DUD
 		cmdLoad.CommandType = CommandType.StoredProcedure
 		Try
             dr = db.ExecuteReader(cmdLoad)
-            ' One grid row is added for each record the procedure returns.
-            While dr.Read
-                DBUserAccountDisplay = New JobStart_BAL.DBUserAccountDisplay
-                dgvDUD.Rows.Add(DBUserAccountDisplay)
-            End While
+            ' The list holds one account for each record the procedure returns.
+            oDUDList.PopulateList(dr)
             dr.Close()
 		Catch e As Exception
             MsgBox("Unable to obtain information from database." & vbNewLine & e.Message, MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Database error")

@@ -3,6 +3,7 @@
 ''' account password.
 ''' </summary>
 Public Class DUDList
+	Implements System.ComponentModel.IListSource
 	Protected _DalDBUserAccountDisplay As Database_DAL.JobStart.DAL.DBUserAccountDisplays
     Protected _DBUserAccountDisplayList As Collection
 	Protected Const k_KEY As String = "K"
@@ -28,6 +29,19 @@ Public Class DUDList
         Security_3
         Security_4
     End Enum
+
+    ''' <summary>
+    ''' What a grid bound to this list shows: the accounts read by PopulateList.
+    ''' </summary>
+    Public Function GetList() As IList Implements System.ComponentModel.IListSource.GetList
+        Return _DBUserAccountDisplayList
+    End Function
+
+    Public ReadOnly Property ContainsListCollection() As Boolean Implements System.ComponentModel.IListSource.ContainsListCollection
+        Get
+            Return False
+        End Get
+    End Property
 
     Public Sub PopulateList(ByVal oRdr As IDataReader)
         Dim iRecordCount As Integer

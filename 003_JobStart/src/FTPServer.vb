@@ -143,7 +143,6 @@ Public Class FTPServer
                 ServerRecord.IsDirty = CurrentFTPServer.IsDirty
                 ServerRecord.IsRemoved = CurrentFTPServer.IsRemoved
                 ServerRecord.Save(Nothing)
-                FTPServerList.Add(CurrentFTPServer)
                 CType(FTPServerList.Item(i), JobStart_BAL.FTPServer).IsNew = False
                 CType(FTPServerList.Item(i), JobStart_BAL.FTPServer).IsDirty = False
                 dgvFTPServer.CurrentRow.Selected = True

@@ -274,7 +274,7 @@ Public Class DBUserAccount
         ' show this message until a real ID is set.
         If _DBUserAccountID < 1 Or _JobId < 1 Or _ServerID < 1 Or _DatabaseId < 1 Then
             MsgBox("Some data is missing." & vbNewLine & "Please check that all fields are filled in.", MsgBoxStyle.Information, "Invalid DB user name")
-            Validate = False
+            Return False
         End If
 
         If _DBAccountName.Length = 0 Then
