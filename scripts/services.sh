@@ -1,5 +1,6 @@
-# Sourced by scripts/test.sh and scripts/start.sh: installs what is missing from Debian's packages
-# and starts what the program and its tests need. Safe to run again; running services are kept.
+# Sourced by scripts/test.sh, start.sh and example.sh: installs what is missing from Debian's
+# packages and starts what the program and its tests need. Safe to run again: the database and the
+# SQL Server Agent stand-in start afresh, the display and the FTP server are kept.
 top=$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)
 
 packages="mono-devel libmono-system-windows-forms4.0-cil libgdiplus xvfb xauth ftp python3-pyftpdlib mariadb-server"
