@@ -43,6 +43,17 @@ Friend Class DBHelper
         End Try
     End Function
 
+    ''' <summary>
+    ''' Runs a write command on a connection of its own, or inside the caller's transaction.
+    ''' </summary>
+    Friend Shared Sub ExecuteNonQuery(ByVal cmd As DbCommand, ByVal trn As IDbTransaction)
+        If trn Is Nothing Then
+            DatabaseManager.SQLServer.ExecuteNonQuery(cmd)
+        Else
+            DatabaseManager.SQLServer.ExecuteNonQuery(cmd, CType(trn, DbTransaction))
+        End If
+    End Sub
+
     ' Checks the value passed in and returns the corresponding null 
     ' database value it needs be passed null.
     Friend Shared Function ReplaceZeroWithNull(ByVal Value As Integer) As Object

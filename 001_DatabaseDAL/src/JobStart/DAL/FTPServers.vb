@@ -34,24 +34,13 @@ Public Class FTPServers
         End With
     End Sub
 
-    ''' <summary>
-    ''' Runs the command alone or inside the caller's transaction.
-    ''' </summary>
-    Private Shared Sub Execute(ByVal cmd As DbCommand, ByVal trn As IDbTransaction)
-        If trn Is Nothing Then
-            DatabaseManager.SQLServer.ExecuteNonQuery(cmd)
-        Else
-            DatabaseManager.SQLServer.ExecuteNonQuery(cmd, CType(trn, DbTransaction))
-        End If
-    End Sub
-
     Protected Overridable Sub DoInsert(ByVal trn As IDbTransaction, ByRef FTPServerID As Int32, ByVal AppId As Int32, ByVal ServerId As Int32, ByVal FTPHostCommonName As String, ByVal FTPHostFullName As String, ByVal FTPHostSuffix As String, ByVal FTPUserName As String, ByVal FTPSecurity_1 As Byte(), ByVal FTPSecurity_2 As Byte(), ByVal FTPSecurity_3 As Byte(), ByVal FTPSecurity_4 As Int32, ByVal FTPLocationSubDirectory As String)
 
         Try
 
             Dim cmd As DbCommand = DatabaseManager.SQLServer.GetStoredProcCommand(k_up_tblFTPServers_insert)
             AddFTPServerParameters(cmd, FTPServerID, AppId, ServerId, FTPHostCommonName, FTPHostFullName, FTPHostSuffix, FTPUserName, FTPSecurity_1, FTPSecurity_2, FTPSecurity_3, FTPSecurity_4, FTPLocationSubDirectory)
-            Execute(cmd, trn)
+            DBHelper.ExecuteNonQuery(cmd, trn)
             If CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, k_prm_ReturnValue)) = 0 Then
                 FTPServerID = CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, k_fld_FTPFTPServerId))
             Else
@@ -70,7 +59,7 @@ Public Class FTPServers
 
             Dim cmd As DbCommand = DatabaseManager.SQLServer.GetStoredProcCommand(k_up_tblFTPServers_update)
             AddFTPServerParameters(cmd, FTPServerID, AppId, ServerId, FTPHostCommonName, FTPHostFullName, FTPHostSuffix, FTPUserName, FTPSecurity_1, FTPSecurity_2, FTPSecurity_3, FTPSecurity_4, FTPLocationSubDirectory)
-            Execute(cmd, trn)
+            DBHelper.ExecuteNonQuery(cmd, trn)
             If CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, k_prm_ReturnValue)) <> 0 Then
                 MsgBox("Error updating FTPServer into database." & vbNewLine & CStr(DatabaseManager.SQLServer.GetParameterValue(cmd, k_prm_ErrorMessage)), MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Update error")
             End If
@@ -90,7 +79,7 @@ Public Class FTPServers
                 .AddInParameter(cmd, k_fld_FTPFTPServerId, DbType.Int32, FTPServerID)
                 .AddOutParameter(cmd, k_prm_ErrorMessage, DbType.String, 1000)
             End With
-            Execute(cmd, trn)
+            DBHelper.ExecuteNonQuery(cmd, trn)
             If CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, k_prm_ReturnValue)) = k_ItemInUse Then
                 MsgBox("FTPServer is still being used.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Can't delete FTPServer")
             ElseIf CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, k_prm_ReturnValue)) <> 0 Then

@@ -34,11 +34,7 @@ Public Class JobFiles
         With DatabaseManager.SQLServer
             .AddParameter(cmd, k_prm_ReturnValue, DbType.Int32, 4, ParameterDirection.ReturnValue, True, CType(0, Byte), CType(0, Byte), String.Empty, DataRowVersion.Default, Nothing)
             .AddOutParameter(cmd, k_prm_ErrorMessage, DbType.String, 1000)
-            If trn Is Nothing Then
-                .ExecuteNonQuery(cmd)
-            Else
-                .ExecuteNonQuery(cmd, CType(trn, DbTransaction))
-            End If
+            DBHelper.ExecuteNonQuery(cmd, trn)
             Return CInt(.GetParameterValue(cmd, k_prm_ReturnValue))
         End With
     End Function
