@@ -1,6 +1,7 @@
 # Sourced by scripts/test.sh, start.sh and example.sh: installs what is missing from Debian's
-# packages and starts what the program and its tests need. Safe to run again: the database and the
-# SQL Server Agent stand-in start afresh, the display and the FTP server are kept.
+# packages and starts what the program and its tests need. Safe to run again: the SQL Server Agent
+# stand-in starts afresh, the database (unless the caller sets fresh_db), the display and the FTP
+# server are kept.
 top=$(cd "$(dirname "${BASH_SOURCE[0]}")/.." && pwd)
 
 packages="mono-devel libmono-system-windows-forms4.0-cil libgdiplus xvfb xauth ftp python3-pyftpdlib mariadb-server"
@@ -14,15 +15,17 @@ if [ -z "${DISPLAY:-}" ]; then
     export DISPLAY=:99
     pgrep -f "Xvfb :99" >/dev/null || { Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 1; }
 fi
-# The Job Start database: MariaDB on this machine, database and user jobstart, loaded afresh from
-# the schema and seed files.
+# The Job Start database: MariaDB on this machine, database and user jobstart, loaded from the
+# schema and seed files when it holds no tables yet, or when the caller sets fresh_db.
 pgrep -x mariadbd >/dev/null || service mariadb start >/dev/null
 mariadb -e "CREATE DATABASE IF NOT EXISTS jobstart;
     CREATE USER IF NOT EXISTS 'jobstart'@'localhost' IDENTIFIED BY 'jobstart';
     CREATE USER IF NOT EXISTS 'jobstart'@'127.0.0.1' IDENTIFIED BY 'jobstart';
     GRANT ALL ON jobstart.* TO 'jobstart'@'localhost';
     GRANT ALL ON jobstart.* TO 'jobstart'@'127.0.0.1';"
-cat "$top/001_DatabaseDAL/sql/JobStart.sql" "$top/001_DatabaseDAL/sql/JobStartSeed.sql" | mariadb jobstart
+if [ -n "${fresh_db:-}" ] || [ -z "$(mariadb -N -e 'SHOW TABLES' jobstart)" ]; then
+    cat "$top/001_DatabaseDAL/sql/JobStart.sql" "$top/001_DatabaseDAL/sql/JobStartSeed.sql" | mariadb jobstart
+fi
 
 # The SQL Server Agent stand-in on 127.0.0.1:14330 (the seeded server name), started afresh.
 dotnet build -nologo -v q "$top/stubs/SqlAgent/SqlAgent.vbproj" >/dev/null
