@@ -15,7 +15,15 @@ Public Class MainForm
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
 
+        LoadAccounts()
+    End Sub
+
+    ''' <summary>
+    ''' Lists the accounts as they are stored now.
+    ''' </summary>
+    Private Sub LoadAccounts()
         DBUserAccountDisplayList.Load()
+        dgvAccounts.DataSource = Nothing
         dgvAccounts.DataSource = DBUserAccountDisplayList
     End Sub
 
@@ -44,11 +52,14 @@ Public Class MainForm
         prgRun.Value = 0
         lblStatus.Text = "Running " & account.JobName & " on " & account.ServerName & "..."
         Cursor = Cursors.WaitCursor
+        ' One job is followed at a time: its timer reads the values written above.
+        btnRun.Enabled = False
         SQLJob.SqlServerJobControl(Application, account.ServerName, account.DatabaseName, account.JobName, account.DBAccountName, account.DBAccountPassword)
         If Not SQLJob.CheckAtInterval.Enabled Then
             ' The job was not started, and its messages have been shown.
             Cursor = Cursors.Default
             lblStatus.Text = account.JobName & " was not started."
+            btnRun.Enabled = True
         End If
     End Sub
 
@@ -74,6 +85,7 @@ Public Class MainForm
         End Select
         prgRun.Value = prgRun.Maximum
         Cursor = Cursors.Default
+        btnRun.Enabled = True
     End Sub
 
     Private Sub btnFTPServers_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFTPServers.Click
@@ -86,12 +98,14 @@ Public Class MainForm
         Using Dialog As New DBUserAccountDisplay
             Dialog.ShowDialog(Me)
         End Using
+        LoadAccounts()
     End Sub
 
     Private Sub btnDBUserAccount_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDBUserAccount.Click
         Using Dialog As New DBUserAccount
             Dialog.ShowDialog(Me)
         End Using
+        LoadAccounts()
     End Sub
 
     Private Sub btnDUD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDUD.Click

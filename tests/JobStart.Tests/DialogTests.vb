@@ -126,6 +126,30 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub AccountStoredInADialogIsListedOnTheMainForm()
+        Using form As New JobStart.MainForm, boxes As New MessageBoxes, entry As New Timer With {.Interval = 50}
+            AddHandler entry.Tick,
+                Sub()
+                    Dim dialog = Application.OpenForms.OfType(Of JobStart.DBUserAccount)().SingleOrDefault()
+                    If dialog Is Nothing Then Exit Sub
+                    entry.Stop()
+                    dialog.cboDBUserAccount.Text = "15"
+                    dialog.ComboBox1.Text = "2"
+                    dialog.ComboBox2.Text = "1"
+                    dialog.ComboBox3.Text = "1"
+                    dialog.txtDBAccountName.Text = "loader"
+                    dialog.TextBox2.Text = "Load#2024"
+                    dialog.btnInsert.PerformClick()
+                End Sub
+            form.Show()
+            entry.Start()
+            form.btnDBUserAccount.PerformClick()
+            Assert.Contains(form.dgvAccounts.Rows.Cast(Of DataGridViewRow)(), Function(row) CType(row.DataBoundItem, JobStart_BAL.DBUserAccountDisplay).DBUserAccountID = 15)
+            Assert.Empty(boxes.Titles)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DBUserAccountDialogRefusesAnEmptyEntry()
         Using dialog As New JobStart.DBUserAccount, boxes As New MessageBoxes
             dialog.Show()

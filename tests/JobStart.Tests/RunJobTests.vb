@@ -31,17 +31,20 @@ Public Class RunJobTests
 
     <Fact>
     Public Sub RunSucceedsAndKeepsTheDuration()
-        ' A short duration kept from an earlier run: the first check comes after 2 + 2 seconds.
-        Registry.CurrentUser.CreateSubKey("Software\QuavoRia\Job Start\NightlyLoad").SetValue("SqlJobDuration", "000002")
-        Dim statuses As New List(Of Short)
+        ' A zero duration kept from an earlier run: the first check comes after 2 seconds, while
+        ' the 3-second job still runs, the next one 2 seconds later. Run stays unavailable until
+        ' the outcome shows.
+        Registry.CurrentUser.CreateSubKey("Software\QuavoRia\Job Start\NightlyLoad").SetValue("SqlJobDuration", "000000")
+        Dim statuses As New List(Of String)
         Using form As New JobStart.MainForm, boxes As New MessageBoxes
-            AddHandler form.SQLJob.SuccessStatus, Sub(status) statuses.Add(status)
+            AddHandler form.SQLJob.SuccessStatus, Sub(status) statuses.Add(status & " " & form.btnRun.Enabled)
             form.Show()
             Run(form, 1)
             Assert.True(form.SQLJob.CheckAtInterval.Enabled)
-            Assert.Equal(4000, form.SQLJob.CheckAtInterval.Interval)
+            Assert.False(form.btnRun.Enabled)
+            Assert.Equal(2000, form.SQLJob.CheckAtInterval.Interval)
             WaitForRun(form, 20)
-            Assert.Equal(1S, statuses.Last())
+            Assert.Equal({"-1 False", "1 True"}, statuses)
             Assert.Equal("The job succeeded.", form.lblStatus.Text)
             Assert.True(form.prgRun.Value > 1)
             Assert.Empty(boxes.Titles)
@@ -63,15 +66,16 @@ Public Class RunJobTests
 
     <Fact>
     Public Sub RunningJobUnknownJobAndWrongPasswordAreRefused()
-        Using form As New JobStart.MainForm, boxes As New MessageBoxes
+        Using first As New JobStart.MainForm, form As New JobStart.MainForm, boxes As New MessageBoxes
+            first.Show()
             form.Show()
-            Run(form, 3)
-            Assert.True(form.SQLJob.CheckAtInterval.Enabled)
-            ' The job runs for 30 seconds: a second start finds it running.
+            Run(first, 3)
+            Assert.True(first.SQLJob.CheckAtInterval.Enabled)
+            ' The job runs for 30 seconds: a start from a second Job Start finds it running.
             Run(form, 3)
             Assert.Equal({"LongReport", "Job has not been scheduled to run."}, boxes.Titles)
-            form.SQLJob.CheckAtInterval.Stop()
-            form.SQLJob.ProgBar.Stop()
+            first.SQLJob.CheckAtInterval.Stop()
+            first.SQLJob.ProgBar.Stop()
 
             ' Account 5's job is unknown to the server, account 4's password is refused.
             Run(form, 5)
@@ -80,6 +84,7 @@ Public Class RunJobTests
             Assert.Equal("NightlyLoad was not started.", form.lblStatus.Text)
             Assert.Equal(4, boxes.Titles.Count)
             Assert.Equal(Cursors.Default, form.Cursor)
+            Assert.True(form.btnRun.Enabled)
         End Using
     End Sub
 
