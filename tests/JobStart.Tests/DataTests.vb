@@ -43,13 +43,22 @@ Public Class DataTests
     <Fact>
     Public Sub WritesReportFailuresFromTheReturnValue()
         Dim dal As New Applications
+        Dim accounts As New DBUserAccounts
         Using boxes As New MessageBoxes
-            ' Application 1 is seeded and used by FTP server 1.
-            dal.Insert(1, "Again")
-            dal.Update(999, "Nobody")
-            dal.Delete(1)
-            dal.Delete(998)
+            ' Application 1 is seeded and used by FTP server 1. Each failure is shown, then thrown
+            ' on to the caller.
+            Assert.Throws(Of DataException)(Sub() dal.Insert(1, "Again"))
+            Assert.Throws(Of DataException)(Sub() dal.Update(999, "Nobody"))
+            Assert.Throws(Of DataException)(Sub() dal.Delete(1))
+            Assert.Throws(Of DataException)(Sub() dal.Delete(998))
             Assert.Equal({"Insert error", "Update error", "Can't delete application", "Database error"}, boxes.Titles)
+
+            ' Account 1 is seeded; account 999 is not.
+            Dim bytes As Byte() = Encrypted("x").Encrypt()
+            Assert.Throws(Of DataException)(Sub() accounts.Insert(1, 1, 1, 1, "again", bytes, bytes, bytes, 1))
+            Assert.Throws(Of DataException)(Sub() accounts.Update(999, 1, 1, 1, "nobody", bytes, bytes, bytes, 1))
+            Assert.Throws(Of DataException)(Sub() accounts.Delete(999, 1, 1, 1))
+            Assert.Equal(7, boxes.Titles.Count)
         End Using
         Assert.Equal("Job Start", CStr(Rows(dal.GetDataReader(1)).Single()(1)))
     End Sub
@@ -152,8 +161,8 @@ Public Class DataTests
             Dim server As New FTPServer
             server.Load(1)
             server.IsRemoved = True
-            server.Save()
-            Assert.Equal({"Can't delete FTPServer"}, boxes.Titles)
+            Assert.False(server.Save())
+            Assert.Equal({"Can't delete FTPServer", "database error"}, boxes.Titles)
 
             loaded.IsDirty = True
             Assert.True(loaded.Save())
@@ -161,7 +170,7 @@ Public Class DataTests
             Assert.True(loaded.Save())
             list.Load(0, 2, 1, 1, 7, 1)
             Assert.Equal(0, list.Count)
-            Assert.Single(boxes.Titles)
+            Assert.Equal(2, boxes.Titles.Count)
         End Using
     End Sub
 

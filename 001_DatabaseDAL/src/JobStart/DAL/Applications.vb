@@ -5,9 +5,8 @@ Imports System.Diagnostics.CodeAnalysis
 
 Namespace JobStart.DAL
 ''' <summary>
-''' Data access for the applications list through stored procedures. Database errors caught here are
-''' shown to the user in a message box and are not rethrown, so callers of these methods see no
-''' exception.
+''' Data access for the applications list through stored procedures. A write that fails is shown to
+''' the user in a message box and then thrown on, so the caller, and its transaction, can see it.
 ''' </summary>
 Public Class Applications
 
@@ -64,14 +63,15 @@ Public Class Applications
                 MsgBox("Error inserting new application into database." & vbCrLf _
                        & CType(DatabaseManager.SQLServer.GetParameterValue(cmd, k_prm_ErrorMessage), String), _
                        MsgBoxStyle.Information, "Insert error")
+                Throw New DataException("Error inserting new application into database.")
             End If
 
-        Catch ex As Exception
-            ' Any exception, including connection errors, ends here and is not passed on to the
-            ' caller.
+        Catch ex As Exception When Not TypeOf ex Is DataException
+            ' Any other exception, including connection errors, is shown and passed on to the caller.
             MsgBox("Error inserting new application into database." _
                        & vbCrLf & ex.Message, _
                        MsgBoxStyle.Information, "Database error")
+            Throw
         End Try
 
     End Sub
@@ -118,12 +118,14 @@ Public Class Applications
                 MsgBox("Error updating application into database." & vbCrLf _
                        & CType(DatabaseManager.SQLServer.GetParameterValue(cmd, k_prm_ErrorMessage), String), _
                        MsgBoxStyle.Information, "Update error")
+                Throw New DataException("Error updating application into database.")
             End If
 
-        Catch ex As Exception
+        Catch ex As Exception When Not TypeOf ex Is DataException
             MsgBox("Error updating application into database." & vbCrLf _
                    & ex.Message, _
                    MsgBoxStyle.Information, "Database error")
+            Throw
         End Try
 
     End Sub
@@ -165,10 +167,12 @@ Public Class Applications
             If CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, k_prm_ReturnValue)) = k_ItemInUse Then
                 MsgBox("Application is still being used.", _
                        MsgBoxStyle.Information, "Can't delete application")
+                Throw New DataException("Application is still being used.")
             ElseIf CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, k_prm_ReturnValue)) = 0 Then
             Else
                 MsgBox("Error deleting application.", _
                        MsgBoxStyle.Information, "Database error")
+                Throw New DataException("Error deleting application.")
             End If
         Catch sqlex As SqlException
             ' 547 is SQL Server's constraint-conflict error, raised for example when rows
@@ -180,10 +184,12 @@ Public Class Applications
                 Case Else
                     MsgBox("Error deleting application.", MsgBoxStyle.Information, "Database error")
             End Select
-        Catch ex As Exception
-            ' Non-SQL exceptions also show the generic message, without the exception text.
+            Throw
+        Catch ex As Exception When Not TypeOf ex Is DataException
+            ' Non-SQL exceptions also show the generic message, and are passed on to the caller.
             MsgBox("Error deleting application.", _
                    MsgBoxStyle.Information, "Database error")
+            Throw
         End Try
     End Sub
 

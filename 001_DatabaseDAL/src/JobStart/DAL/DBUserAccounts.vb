@@ -48,10 +48,12 @@ Public Class DBUserAccounts
                 DBUserAccountID = CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, "DBUserAccountID"))
             Else
                 MsgBox("Error inserting new DBUserAccount into database." & vbNewLine & CStr(DatabaseManager.SQLServer.GetParameterValue(cmd, "@ErrorMessage")), MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Insert error")
+                Throw New DataException("Error inserting new DBUserAccount into database.")
             End If
 
-        Catch ex As Exception
+        Catch ex As Exception When Not TypeOf ex Is DataException
             MsgBox("Error inserting new DBUserAccount into database." & vbNewLine & ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Database error")
+            Throw
         End Try
 
     End Sub
@@ -85,10 +87,12 @@ Public Class DBUserAccounts
             If CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, "@Return_Value")) = 0 Then
             Else
                 MsgBox("Error updating DBUserAccount into database." & vbNewLine & CStr(DatabaseManager.SQLServer.GetParameterValue(cmd, "@ErrorMessage")), MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Update error")
+                Throw New DataException("Error updating DBUserAccount into database.")
             End If
 
-        Catch ex As Exception
+        Catch ex As Exception When Not TypeOf ex Is DataException
             MsgBox("Error updating DBUserAccount into database." & vbNewLine & ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Database error")
+            Throw
         End Try
 
     End Sub
@@ -114,8 +118,10 @@ Public Class DBUserAccounts
             End If
             If CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, "@Return_Value")) = -100 Then
                 MsgBox("DBUserAccount is still being used.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Can't delete DBUserAccount")
+                Throw New DataException("DBUserAccount is still being used.")
             ElseIf CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, "@Return_Value")) <> 0 Then
                 MsgBox("Error deleting DBUserAccount.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Database error")
+                Throw New DataException("Error deleting DBUserAccount.")
             End If
 
         Catch ex As SqlClient.SqlException
@@ -129,9 +135,11 @@ Public Class DBUserAccounts
                     MsgBox("Error deleting DBUserAccount.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Database error")
 
             End Select
+            Throw
 
-        Catch ex As Exception
+        Catch ex As Exception When Not TypeOf ex Is DataException
             MsgBox("Error deleting DBUserAccount.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Database error")
+            Throw
         End Try
     End Sub
 

@@ -121,6 +121,9 @@ Public Class DatabaseManager
             conStrSection.ConnectionStrings("Local").ConnectionString = Ret
 
             databaseConfiguration.Save()
+            ' The session reads the saved string from here on, and the Local database is made anew.
+            ConfigurationManager.RefreshSection("connectionStrings")
+            _Local = Nothing
         End If
 
         ' Set the local database for use throughout the session

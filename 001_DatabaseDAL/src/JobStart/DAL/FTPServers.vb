@@ -45,10 +45,12 @@ Public Class FTPServers
                 FTPServerID = CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, k_fld_FTPFTPServerId))
             Else
                 MsgBox("Error inserting new FTPServer into database." & vbNewLine & CStr(DatabaseManager.SQLServer.GetParameterValue(cmd, k_prm_ErrorMessage)), MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Insert error")
+                Throw New DataException("Error inserting new FTPServer into database.")
             End If
 
-        Catch ex As Exception
+        Catch ex As Exception When Not TypeOf ex Is DataException
             MsgBox("Error inserting new FTPServer into database." & vbNewLine & ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Database error")
+            Throw
         End Try
 
     End Sub
@@ -62,10 +64,12 @@ Public Class FTPServers
             DBHelper.ExecuteNonQuery(cmd, trn)
             If CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, k_prm_ReturnValue)) <> 0 Then
                 MsgBox("Error updating FTPServer into database." & vbNewLine & CStr(DatabaseManager.SQLServer.GetParameterValue(cmd, k_prm_ErrorMessage)), MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Update error")
+                Throw New DataException("Error updating FTPServer into database.")
             End If
 
-        Catch ex As Exception
+        Catch ex As Exception When Not TypeOf ex Is DataException
             MsgBox("Error updating FTPServer into database." & vbNewLine & ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Database error")
+            Throw
         End Try
 
     End Sub
@@ -82,8 +86,10 @@ Public Class FTPServers
             DBHelper.ExecuteNonQuery(cmd, trn)
             If CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, k_prm_ReturnValue)) = k_ItemInUse Then
                 MsgBox("FTPServer is still being used.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Can't delete FTPServer")
+                Throw New DataException("FTPServer is still being used.")
             ElseIf CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, k_prm_ReturnValue)) <> 0 Then
                 MsgBox("Error deleting FTPServer.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Database error")
+                Throw New DataException("Error deleting FTPServer.")
             End If
 
         Catch ex As SqlClient.SqlException
@@ -96,9 +102,11 @@ Public Class FTPServers
                     MsgBox("Error deleting FTPServer.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Database error")
 
             End Select
+            Throw
 
-        Catch ex As Exception
+        Catch ex As Exception When Not TypeOf ex Is DataException
             MsgBox("Error deleting FTPServer.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Database error")
+            Throw
         End Try
     End Sub
 

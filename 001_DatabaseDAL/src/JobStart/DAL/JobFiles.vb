@@ -44,9 +44,11 @@ Public Class JobFiles
             Dim cmd As DbCommand = Nothing
             If ExecuteWrite(trn, k_up_tblJobFiles_insert, JobId, ServerId, DatabaseId, FileId, FTPServerId, cmd) <> 0 Then
                 MsgBox("Error inserting new JobFile into database." & vbNewLine & CStr(DatabaseManager.SQLServer.GetParameterValue(cmd, k_prm_ErrorMessage)), MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Insert error")
+                Throw New DataException("Error inserting new JobFile into database.")
             End If
-        Catch ex As Exception
+        Catch ex As Exception When Not TypeOf ex Is DataException
             MsgBox("Error inserting new JobFile into database." & vbNewLine & ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Database error")
+            Throw
         End Try
     End Sub
 
@@ -55,9 +57,11 @@ Public Class JobFiles
             Dim cmd As DbCommand = Nothing
             If ExecuteWrite(trn, k_up_tblJobFiles_update, JobId, ServerId, DatabaseId, FileId, FTPServerId, cmd) <> 0 Then
                 MsgBox("Error updating JobFile into database." & vbNewLine & CStr(DatabaseManager.SQLServer.GetParameterValue(cmd, k_prm_ErrorMessage)), MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Update error")
+                Throw New DataException("Error updating JobFile into database.")
             End If
-        Catch ex As Exception
+        Catch ex As Exception When Not TypeOf ex Is DataException
             MsgBox("Error updating JobFile into database." & vbNewLine & ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Database error")
+            Throw
         End Try
     End Sub
 
@@ -67,8 +71,10 @@ Public Class JobFiles
             Dim ReturnValue As Integer = ExecuteWrite(trn, k_up_tblJobFiles_delete, JobId, ServerId, DatabaseId, FileId, FTPServerId, cmd)
             If ReturnValue = k_ItemInUse Then
                 MsgBox("JobFile is still being used.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Can't delete JobFile")
+                Throw New DataException("JobFile is still being used.")
             ElseIf ReturnValue <> 0 Then
                 MsgBox("Error deleting JobFile.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Database error")
+                Throw New DataException("Error deleting JobFile.")
             End If
         Catch ex As SqlClient.SqlException
             Select Case ex.Number
@@ -77,8 +83,10 @@ Public Class JobFiles
                 Case Else
                     MsgBox("Error deleting JobFile.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Database error")
             End Select
-        Catch ex As Exception
+            Throw
+        Catch ex As Exception When Not TypeOf ex Is DataException
             MsgBox("Error deleting JobFile.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Database error")
+            Throw
         End Try
     End Sub
 
