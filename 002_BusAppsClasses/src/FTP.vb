@@ -159,7 +159,7 @@ Public Class FTP
         i = InStrRev(_ClientPathFileName(0), "\") - 1
         iCount = InStrRev(_ClientPathFileName(0), "\") + 1
         Dim sPath As String = Left(_ClientPathFileName(0), i)
-        Dim sPathNoDrive As String = Mid(_ClientPathFileName(0), 4, i - 3)
+        Dim sPathNoDrive As String = Mid(_ClientPathFileName(0), 4, Math.Max(i - 3, 0))
 
         For i = 0 To ClientFileCount - 1
             sClientFileName(i) = Microsoft.VisualBasic.Right(_ClientPathFileName(i), _ClientPathFileName(i).Length - iCount + 1)
@@ -209,7 +209,7 @@ Public Class FTP
             PrintLine(iFTPLineNumber, "cd " + _FTPFolderPath)
         End If
         For iX = 0 To ClientFileCount - 1
-            sPutOrGet = _GetOrPut(iX)
+            sPutOrGet = LCase(_GetOrPut(iX))
             If sPutOrGet = "put" Then
                 PrintLine(iFTPLineNumber, "put """ + sClientFileName(iX) + """ """ + sFTPFileName(iX) + """ ")
             ElseIf sPutOrGet = "get" Then

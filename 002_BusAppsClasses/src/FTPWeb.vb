@@ -120,18 +120,23 @@ Public Class FTPWeb
             Dim myContent(CInt(fStream.Length)) As Byte
             fStream.Read(myContent, 0, CInt(fStream.Length))
 
-            reqStream = ftpReq.GetRequestStream()
-            reqStream.Write(myContent, 0, CInt(fStream.Length))
-            'Opens a file fStream and read file into buffer and write buffer to FTP stream.
-            fStream.Close()
+            Try
+                reqStream = ftpReq.GetRequestStream()
+                reqStream.Write(myContent, 0, CInt(fStream.Length))
+            Finally
+                'Opens a file fStream and read file into buffer and write buffer to FTP stream.
+                fStream.Close()
+            End Try
 
             reqStream.Close()
 
             ftpResponse = CType(ftpReq.GetResponse(), FtpWebResponse)
             ftpStatusMessage = ftpResponse.StatusDescription
+            ftpResponse.Close()
             '*****IMPORTANT*****
             'when using your filename in the folder for the stream use ONLY your file name, path and drive do not allow any spaces in the file name
             '*****IMPORTANT*****
         Next
+        Return True
     End Function
 End Class

@@ -37,6 +37,12 @@ Public Class EncryptionTests
         Dim dec As New Password.Encryption With {.TextToDecrypt = cipher}
         Assert.Equal("abcXYZ09", dec.Decrypt())
         Assert.Equal(String.Empty, New Password.Encryption With {.TextToEncrypt = ""}.Encrypt())
+
+        ' A trailing space begins the cipher; a character past 255, or a long text, shifts past 255.
+        For Each plain In {"pass word ", "Paß€", New String("z"c, 200)}
+            cipher = New Password.Encryption With {.TextToEncrypt = plain}.Encrypt()
+            Assert.Equal(plain, New Password.Encryption With {.TextToDecrypt = cipher}.Decrypt())
+        Next
     End Sub
 
 End Class

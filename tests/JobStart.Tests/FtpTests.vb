@@ -21,12 +21,12 @@ Public Class FtpTests
         ftp.PerformFTP()
     End Sub
 
-    Private Sub ByWebRequest(job As String, clientName As String, serverName As String)
-        Dim ftp As New FTPWeb With {.FTPServer = "127.0.0.1:2121", .FTPUsrName = "ftpuser",
+    Private Function ByWebRequest(job As String, clientName As String, serverName As String, Optional server As String = "127.0.0.1:2121") As Boolean
+        Dim ftp As New FTPWeb With {.FTPServer = server, .FTPUsrName = "ftpuser",
             .FTPUsrPassword = "ftp#pass1", .FTPFolderPath = "transfer",
             .ClntFileName = ClientPath(clientName), .FTPFileName = serverName, .PutOrGet = job}
-        ftp.PerformFTP()
-    End Sub
+        Return ftp.PerformFTP()
+    End Function
 
     <Fact>
     Public Sub ScriptPutSendsTheClientFile()
@@ -42,7 +42,8 @@ Public Class FtpTests
         Dim bytes As Byte() = Content("script get")
         File.WriteAllBytes(Path.Combine(ServerFolder, "script-get-remote.txt"), bytes)
         File.Delete(Path.Combine(ClientFolder, "script-get.txt"))
-        ByScript("get", "script-get.txt", "script-get-remote.txt")
+        ' Upper case, as the class's own notes ask.
+        ByScript("GET", "script-get.txt", "script-get-remote.txt")
         Assert.Equal(bytes, File.ReadAllBytes(Path.Combine(ClientFolder, "script-get.txt")))
     End Sub
 
@@ -51,6 +52,14 @@ Public Class FtpTests
         File.WriteAllBytes(Path.Combine(ServerFolder, "script-delete-remote.txt"), Content("script delete"))
         ByScript("delete", "script-delete.txt", "script-delete-remote.txt")
         Assert.False(File.Exists(Path.Combine(ServerFolder, "script-delete-remote.txt")))
+
+        ' A client file in the root, as in D:\filename.
+        File.WriteAllBytes(Path.Combine(ServerFolder, "script-delete-remote.txt"), Content("script delete"))
+        Dim ftp As New FTP With {.BatFileName = "FtpCmd.bat", .FTPHostFullName = "127.0.0.1 2121",
+            .FTPUsrName = "ftpuser", .FTPUsrPassword = "ftp#pass1", .FTPFolderPath = "transfer",
+            .ClntFileName = "/.\script-delete.txt", .FTPFileName = "script-delete-remote.txt", .PutOrGet = "delete"}
+        ftp.PerformFTP()
+        Assert.False(File.Exists(Path.Combine(ServerFolder, "script-delete-remote.txt")))
     End Sub
 
     <Fact>
@@ -58,8 +67,12 @@ Public Class FtpTests
         Dim bytes As Byte() = Content("web put")
         File.WriteAllBytes(Path.Combine(ClientFolder, "web-put.txt"), bytes)
         File.Delete(Path.Combine(ServerFolder, "web-put-remote.txt"))
-        ByWebRequest("put", "web-put.txt", "web-put-remote.txt")
+        Assert.True(ByWebRequest("put", "web-put.txt", "web-put-remote.txt"))
         Assert.Equal(bytes, File.ReadAllBytes(Path.Combine(ServerFolder, "web-put-remote.txt")))
+
+        ' No server there: the client file is closed all the same.
+        Assert.ThrowsAny(Of Exception)(Function() ByWebRequest("put", "web-put.txt", "web-put-remote.txt", "127.0.0.1:1"))
+        File.Open(Path.Combine(ClientFolder, "web-put.txt"), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
     End Sub
 
     <Fact>
@@ -67,7 +80,7 @@ Public Class FtpTests
         Dim bytes As Byte() = Content("web get")
         File.WriteAllBytes(Path.Combine(ServerFolder, "web-get-remote.txt"), bytes)
         File.Delete(Path.Combine(ClientFolder, "web-get.txt"))
-        ByWebRequest("get", "web-get.txt", "web-get-remote.txt")
+        Assert.True(ByWebRequest("get", "web-get.txt", "web-get-remote.txt"))
         Assert.Equal(bytes, File.ReadAllBytes(Path.Combine(ClientFolder, "web-get.txt")))
     End Sub
 

@@ -15,9 +15,6 @@ Public Class Encryption
         End Set
     End Property
     Public Property TextToDecrypt() As String
-        '******IMPORTANT********
-        'this class is not complete, it does NOT work to Encrypt or Decrypt with this logic
-        '******IMPORTANT********
         Get
             Return TextToDecrypt_Priv
         End Get
@@ -32,7 +29,7 @@ Public Class Encryption
 
     Public Function Encrypt() As String
 
-        Dim MyTextBytes() As Byte, i As Integer, s As String
+        Dim MyTextBytes() As Integer, i As Integer, s As String
         Dim ByteReturn() As Char
 
         Dim chars() As Char = TextToEncrypt_Priv.ToCharArray
@@ -45,7 +42,7 @@ Public Class Encryption
         If chars.Length > 0 Then
 
             For i = 0 To chars.Length - 1
-                MyTextBytes(i) = CByte(AscW(chars(chars.Length - 1 - i)) + i)
+                MyTextBytes(i) = AscW(chars(chars.Length - 1 - i)) + i
                 ByteReturn(i) = ChrW(MyTextBytes(i))
                 s = s & ByteReturn(i)
             Next i
@@ -56,10 +53,10 @@ Public Class Encryption
     End Function
 
     Public Function Decrypt() As String
-        Dim MyTextBytes() As Byte, ByteReturn() As Char
+        Dim MyTextBytes() As Integer, ByteReturn() As Char
         Dim len As Integer, i As Integer, s As String
 
-        Dim chars As Char() = CType(Trim(New String(TextToDecrypt_Priv.ToCharArray)), Char())
+        Dim chars As Char() = CType(RTrim(New String(TextToDecrypt_Priv.ToCharArray)), Char())
 
         ReDim MyTextBytes(chars.Length - 1)
         ReDim ByteReturn(chars.Length - 1)
@@ -70,7 +67,7 @@ Public Class Encryption
             len = chars.Length - 1
             For i = 0 To chars.Length - 1
 
-                MyTextBytes(i) = CByte(AscW(chars((chars.Length - 1) - i)) - len)
+                MyTextBytes(i) = AscW(chars((chars.Length - 1) - i)) - len
                 ByteReturn(i) = ChrW(MyTextBytes(i))
                 s = s & ByteReturn(i)
                 len = len - 1
