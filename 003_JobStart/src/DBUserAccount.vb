@@ -33,18 +33,21 @@ Public Class DBUserAccount
 
         Dim enc As New BusAppsClasses.Security.Encyrption
         Dim jAccount As JobStart_BAL.DBUserAccount
-        jAccount = DBUserAccountList.Item(3)
+        ' The fourth account is shown only when there is one.
+        If DBUserAccountList.Count > 3 Then
+            jAccount = DBUserAccountList.Item(3)
 
-        ' ReDim takes the upper bound, so Security_4 = 16 sizes TextToDecrypt to indices 0 to 15,
-        ' one slot per copied element.
-        ReDim enc.TextToDecrypt(jAccount.Security_4 - 1)
-        For i = 0 To jAccount.Security_4 - 1
-            enc.TextToDecrypt(i) = jAccount.Security_1(i)
-        Next
-        ' Key and IV come from the same account entry and must be set before Decrypt runs.
-        enc.Key.Key = jAccount.Security_2
-        enc.Key.IV = jAccount.Security_3
-        txtDBAccountName.Text = enc.Decrypt
+            ' ReDim takes the upper bound, so Security_4 = 16 sizes TextToDecrypt to indices 0 to 15,
+            ' one slot per copied element.
+            ReDim enc.TextToDecrypt(jAccount.Security_4 - 1)
+            For i = 0 To jAccount.Security_4 - 1
+                enc.TextToDecrypt(i) = jAccount.Security_1(i)
+            Next
+            ' Key and IV come from the same account entry and must be set before Decrypt runs.
+            enc.Key.Key = jAccount.Security_2
+            enc.Key.IV = jAccount.Security_3
+            txtDBAccountName.Text = enc.Decrypt
+        End If
         ' Add any initialization after the InitializeComponent() call.
 
     End Sub

@@ -61,10 +61,11 @@ Public Class DBUserAccountDisplay
                 objDBUserAccount.IsNew = dbuserAccountDisplay.IsNew
                 objDBUserAccount.IsDirty = dbuserAccountDisplay.IsDirty
                 objDBUserAccount.IsRemoved = dbuserAccountDisplay.IsRemoved
-                objDBUserAccount.Save(Nothing)
-
-                CType(DBUserAccountDisplayList.Item(iListCount), JobStart_BAL.DBUserAccountDisplay).IsNew = False
-                CType(DBUserAccountDisplayList.Item(iListCount), JobStart_BAL.DBUserAccountDisplay).IsDirty = False
+                ' A row that isn't saved keeps its flags, so it is sent again as it is.
+                If objDBUserAccount.Save(Nothing) Then
+                    CType(DBUserAccountDisplayList.Item(iListCount), JobStart_BAL.DBUserAccountDisplay).IsNew = False
+                    CType(DBUserAccountDisplayList.Item(iListCount), JobStart_BAL.DBUserAccountDisplay).IsDirty = False
+                End If
                 
                 dgvDBUserAccountDisplay.CurrentRow.Selected = True
                 If iInsertCount = 1 Then
@@ -135,10 +136,11 @@ Public Class DBUserAccountDisplay
                 objDBUserAccount.IsNew = dbuserAccountDisplay.IsNew
                 objDBUserAccount.IsDirty = dbuserAccountDisplay.IsDirty
                 objDBUserAccount.IsRemoved = dbuserAccountDisplay.IsRemoved
-                objDBUserAccount.Save(Nothing)
-
-                CType(DBUserAccountDisplayList.Item(iListCount), JobStart_BAL.DBUserAccountDisplay).IsNew = False
-                CType(DBUserAccountDisplayList.Item(iListCount), JobStart_BAL.DBUserAccountDisplay).IsDirty = False
+                ' A row that isn't saved keeps its flags, so it is sent again as it is.
+                If objDBUserAccount.Save(Nothing) Then
+                    CType(DBUserAccountDisplayList.Item(iListCount), JobStart_BAL.DBUserAccountDisplay).IsNew = False
+                    CType(DBUserAccountDisplayList.Item(iListCount), JobStart_BAL.DBUserAccountDisplay).IsDirty = False
+                End If
 
 
                 dgvDBUserAccountDisplay.CurrentRow.Selected = True

@@ -71,11 +71,13 @@ Public Class FTPServer
                 ServerRecord.IsNew = CurrentFTPServer.IsNew
                 ServerRecord.IsDirty = CurrentFTPServer.IsDirty
                 ServerRecord.IsRemoved = CurrentFTPServer.IsRemoved
-                ServerRecord.Save(Nothing)
-                dgvFTPServer.CurrentCell = dgvFTPServer.Item(0, FTPServerList.Count - 1)
-                dgvFTPServer.CurrentCell.Value = ServerRecord.FTPServerID
-                CType(FTPServerList.Item(i), JobStart_BAL.FTPServer).IsNew = False
-                CType(FTPServerList.Item(i), JobStart_BAL.FTPServer).IsDirty = False
+                ' A row that isn't saved keeps its flags, so it is sent again as it is.
+                If ServerRecord.Save(Nothing) Then
+                    dgvFTPServer.CurrentCell = dgvFTPServer.Item(0, i)
+                    dgvFTPServer.CurrentCell.Value = ServerRecord.FTPServerID
+                    CType(FTPServerList.Item(i), JobStart_BAL.FTPServer).IsNew = False
+                    CType(FTPServerList.Item(i), JobStart_BAL.FTPServer).IsDirty = False
+                End If
                 dgvFTPServer.CurrentRow.Selected = True
                 If NewRecs = 1 Then
                     dgvFTPServer.FindForm.Text = "1 new row inserted. "
@@ -142,9 +144,10 @@ Public Class FTPServer
                 ServerRecord.IsNew = CurrentFTPServer.IsNew
                 ServerRecord.IsDirty = CurrentFTPServer.IsDirty
                 ServerRecord.IsRemoved = CurrentFTPServer.IsRemoved
-                ServerRecord.Save(Nothing)
-                CType(FTPServerList.Item(i), JobStart_BAL.FTPServer).IsNew = False
-                CType(FTPServerList.Item(i), JobStart_BAL.FTPServer).IsDirty = False
+                If ServerRecord.Save(Nothing) Then
+                    CType(FTPServerList.Item(i), JobStart_BAL.FTPServer).IsNew = False
+                    CType(FTPServerList.Item(i), JobStart_BAL.FTPServer).IsDirty = False
+                End If
                 dgvFTPServer.CurrentRow.Selected = True
                 dgvFTPServer.FindForm.Text = "new row inserted"
                 If NewRecs = 1 Then

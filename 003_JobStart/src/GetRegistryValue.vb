@@ -43,7 +43,7 @@ Public Class GetRegistryValue
         If rk Is Nothing Then
             _SubKeyValue = ""
         Else
-            rk.OpenSubKey(_Key, True)
+            rk.OpenSubKey(_Key, True)?.Close()
             ' SubKey is the value name; an absent value also returns an empty string.
             _SubKeyValue = rk.GetValue(_SubKey, "")
             rk.Close()
@@ -60,8 +60,9 @@ Public Class GetRegistryValue
     Public Sub WriteLocalMachineSubKeyValue()
         Dim rk As RegistryKey
         rk = Registry.LocalMachine.OpenSubKey(_Key, True)
-        rk.OpenSubKey(_Key, True)
+        rk.OpenSubKey(_Key, True)?.Close()
         rk.SetValue(_SubKey, _SubKeyValue)
+        rk.Close()
 
     End Sub
 
@@ -76,7 +77,7 @@ Public Class GetRegistryValue
         If rk Is Nothing Then
             _SubKeyValue = ""
         Else
-            rk.OpenSubKey(_Key, True)
+            rk.OpenSubKey(_Key, True)?.Close()
             _SubKeyValue = rk.GetValue(_SubKey, "")
             rk.Close()
         End If
@@ -88,8 +89,9 @@ Public Class GetRegistryValue
     Public Sub WriteCurrentUserSubKeyValue()
         Dim rk As RegistryKey
         rk = Registry.CurrentUser.OpenSubKey(_Key, True)
-        rk.OpenSubKey(_Key, True)
+        rk.OpenSubKey(_Key, True)?.Close()
         rk.SetValue(_SubKey, _SubKeyValue)
+        rk.Close()
 
     End Sub
 

@@ -46,8 +46,6 @@ Public Class MainForm
         RegKey.SetValue("curr2", Password.Key.Key)
         RegKey.SetValue("curr3", Password.Key.IV)
         RegKey.Close()
-        ' CheckLastRunStatus keeps the run's duration under the application's own key.
-        Registry.CurrentUser.CreateSubKey(k_RegistryKey & "\" & Application).Close()
 
         prgRun.Value = 0
         lblStatus.Text = "Running " & account.JobName & " on " & account.ServerName & "..."

@@ -95,6 +95,7 @@ Public Class SQLJobClass
                    ex.InnerException)
 
             RaiseEvent SetCursor(Cursors.Default)
+            cn.Close()
         End Try
 
         If Success Then
@@ -155,7 +156,7 @@ Public Class SQLJobClass
         End If
 
         Try
-            RegKey.OpenSubKey("Software\QuavoRia\Job Start\" & Application, True)
+            RegKey.OpenSubKey("Software\QuavoRia\Job Start\" & Application, True)?.Close()
             JobDuration = CStr(RegKey.GetValue("SqlJobDuration", "000030")) ' duration held as a 6-character hhmmss string
 
             RegKey.Close()
@@ -208,7 +209,7 @@ Public Class SQLJobClass
             Exit Sub
         End If
 
-        RegKey.OpenSubKey("Software\QuavoRia\Job Start", True)
+        RegKey.OpenSubKey("Software\QuavoRia\Job Start", True)?.Close()
         Application = CStr(RegKey.GetValue("currApplication", " "))
         Server = CStr(RegKey.GetValue("currServer", " "))
         Database = CStr(RegKey.GetValue("currDB", " "))
@@ -223,8 +224,16 @@ Public Class SQLJobClass
 
         RegKey.Close()
 
-        ' check if run was successful
-        ConnectToDbSQLServerAuth(cn, cmd, Server, Database, Account, sPass)
+        ' check if run was successful; no tick starts while the connection, and any message box it
+        ' shows, is pending
+        CheckAtInterval.Stop()
+        If ConnectToDbSQLServerAuth(cn, cmd, Server, Database, Account, sPass) = False Then
+            ' The server can't be reached, so the check ends as undetermined.
+            ProgBar.Stop()
+            RaiseEvent SuccessStatus(JOB_STATUS_UNDETERMINED)
+            Exit Sub
+        End If
+        CheckAtInterval.Start()
 
         Dim sSql As String = "msdb.dbo.sp_help_job @job_name = @JobName, @job_aspect = 'JOB', @execution_status = 1"
 
@@ -301,6 +310,8 @@ Public Class SQLJobClass
         Dim cn As SqlConnection = New SqlConnection
         Dim dr As SqlDataReader
 
+        ' Stays undetermined unless the job's history gives its outcome.
+        CheckLastRunStatus = JOB_STATUS_UNDETERMINED
         ConnectToDbSQLServerAuth(cn, cmd, Server, Database, Account, Password)
 
         ' The date comes from the server clock, not the client's, so it matches the run dates in
@@ -351,8 +362,8 @@ Public Class SQLJobClass
 
             Try
                 dr = cmd2.ExecuteReader()
-                ' If no history row is read, or an exception is caught, nothing is assigned and
-                ' the function returns Integer's default 0, which the tick reports as JOB_FAILED.
+                ' If no history row is read, or an exception is caught, the function returns
+                ' JOB_STATUS_UNDETERMINED.
                 If dr.Read Then
                     ' check if history exists for the above
                     If Not IsDBNull(dr.GetValue(8)) Then
@@ -369,8 +380,8 @@ Public Class SQLJobClass
                             ' this value is written to the registry padded to 6 digits
                             ' 000030 = 30 seconds, 005230 = 5 mins 30 secs
 
-                            Dim regKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\QuavoRia\Job Start\" & Application, True)
-                            regKey.OpenSubKey("Software\QuavoRia\Job Start\" & Application, True)
+                            Dim regKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\QuavoRia\Job Start\" & Application)
+                            regKey.OpenSubKey("Software\QuavoRia\Job Start\" & Application, True)?.Close()
 
                             Dim Ch(5) As String
                             Dim i As Integer

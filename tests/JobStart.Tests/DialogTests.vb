@@ -97,10 +97,17 @@ Public Class DialogTests
             unnamed.DatabaseId = 2
             dialog.btnUpdate.PerformClick()
             Assert.Equal({"Invalid DB user name", "Invalid DB user name"}, boxes.Titles)
+
+            ' A refused row stays new: once named it is inserted.
+            unnamed.DBAccountName = "named"
+            dialog.btnUpdate.PerformClick()
+            Assert.All(boxes.Titles, Sub(title) Assert.Equal("Invalid DB user name", title))
         End Using
         Dim stored As New JobStart_BAL.DBUserAccountList
-        stored.Load("DBUserAccountID < 1 OR DBUserAccountID = 14")
+        stored.Load("DBUserAccountID < 1")
         Assert.Equal(0, stored.Count)
+        stored.Load("DBUserAccountID = 14")
+        Assert.Equal("named", stored.Item("14").DBAccountName)
     End Sub
 
     <Fact>
@@ -146,6 +153,25 @@ Public Class DialogTests
             form.btnDBUserAccount.PerformClick()
             Assert.Contains(form.dgvAccounts.Rows.Cast(Of DataGridViewRow)(), Function(row) CType(row.DataBoundItem, JobStart_BAL.DBUserAccountDisplay).DBUserAccountID = 15)
             Assert.Empty(boxes.Titles)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DBUserAccountDialogOpensWithFewerThanFourAccounts()
+        Using cn As New MySqlConnector.MySqlConnection(Configuration.ConfigurationManager.ConnectionStrings("JobStartServerUser").ConnectionString)
+            cn.Open()
+            Dim run = Sub(sql As String) Call New MySqlConnector.MySqlCommand(sql, cn).ExecuteNonQuery()
+            run("CREATE TABLE KeptAccounts AS SELECT * FROM tblDBUserAccounts WHERE DBUserAccountID > 3")
+            run("DELETE FROM tblDBUserAccounts WHERE DBUserAccountID > 3")
+            Try
+                Using dialog As New JobStart.DBUserAccount
+                    Assert.Equal(3, dialog.DBUserAccountList.Count)
+                    Assert.Equal("", dialog.txtDBAccountName.Text)
+                End Using
+            Finally
+                run("INSERT INTO tblDBUserAccounts SELECT * FROM KeptAccounts")
+                run("DROP TABLE KeptAccounts")
+            End Try
         End Using
     End Sub
 

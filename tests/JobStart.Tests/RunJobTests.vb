@@ -29,6 +29,26 @@ Public Class RunJobTests
         End While
     End Sub
 
+    ''' <summary>
+    ''' Hands the form's job check the details of a job, as Run leaves them, and lets it check.
+    ''' </summary>
+    Private Shared Sub Follow(ByVal form As JobStart.MainForm, ByVal job As String, ByVal server As String)
+        Dim password As New BusAppsClasses.Security.Encyrption With {.TextToEncrypt = "Load#2024"}
+        Using key As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\QuavoRia\Job Start")
+            key.SetValue("currApplication", job)
+            key.SetValue("currServer", server)
+            key.SetValue("currDB", "Sales")
+            key.SetValue("currJob", job)
+            key.SetValue("currAccount", "loader")
+            key.SetValue("currPassword", password.Encrypt())
+            key.SetValue("curr2", password.Key.Key)
+            key.SetValue("curr3", password.Key.IV)
+        End Using
+        form.SQLJob.CheckAtInterval.Interval = 100
+        form.SQLJob.CheckAtInterval.Start()
+        WaitForRun(form, 5)
+    End Sub
+
     <Fact>
     Public Sub RunSucceedsAndKeepsTheDuration()
         ' A zero duration kept from an earlier run: the first check comes after 2 seconds, while
@@ -43,6 +63,8 @@ Public Class RunJobTests
             Assert.True(form.SQLJob.CheckAtInterval.Enabled)
             Assert.False(form.btnRun.Enabled)
             Assert.Equal(2000, form.SQLJob.CheckAtInterval.Interval)
+            ' A first run of the application: its key is made when the duration is kept.
+            Registry.CurrentUser.DeleteSubKeyTree("Software\QuavoRia\Job Start\NightlyLoad")
             WaitForRun(form, 20)
             Assert.Equal({"-1 False", "1 True"}, statuses)
             Assert.Equal("The job succeeded.", form.lblStatus.Text)
@@ -85,6 +107,23 @@ Public Class RunJobTests
             Assert.Equal(4, boxes.Titles.Count)
             Assert.Equal(Cursors.Default, form.Cursor)
             Assert.True(form.btnRun.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CheckWithoutHistoryOrServerIsUndetermined()
+        Using form As New JobStart.MainForm, boxes As New MessageBoxes
+            form.Show()
+            ' IdleJob is not running and has no history yet.
+            Follow(form, "IdleJob", "127.0.0.1,14330")
+            Assert.Equal("The job's outcome could not be determined.", form.lblStatus.Text)
+            Assert.Empty(boxes.Titles)
+
+            ' The server can't be reached any more: one message, and the check ends.
+            Follow(form, "IdleJob", "127.0.0.1,1")
+            Assert.False(form.SQLJob.CheckAtInterval.Enabled)
+            Assert.Equal("The job's outcome could not be determined.", form.lblStatus.Text)
+            Assert.Single(boxes.Titles)
         End Using
     End Sub
 
