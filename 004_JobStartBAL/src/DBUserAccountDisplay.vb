@@ -278,11 +278,10 @@ Public Class DBUserAccountDisplay
         Try
             rdr = _DalDBUserAccountDisplay.GetDataReader()
             If rdr.Read() Then
-                _IsNew = False
                 _DBUserAccountID = rdr.GetInt32(0)
                 _JobId = rdr.GetInt32(1)
                 ' GetString throws on a null column, which ends loading in the Catch with the
-                ' earlier fields already set.
+                ' earlier fields already set and IsNew not yet cleared.
                 _JobName = Trim(rdr.GetString(2))
                 _ServerID = rdr.GetInt32(3)
                 _ServerName = Trim(rdr.GetString(4))
@@ -295,6 +294,7 @@ Public Class DBUserAccountDisplay
                 _Security_4 = rdr.GetInt32(11)
                 ' DBAccountPassword is not read by Load and keeps its prior value.
                 _IsDirty = False
+                _IsNew = False
             End If
         Catch ex As Exception
             MsgBox("Unable to load database information for DB user account displays.", MsgBoxStyle.Information, "Database error")

@@ -127,10 +127,14 @@ Public Class DBUserAccountDisplayList
 			Return _DBUserAccountDisplayList(index + 1)
 		End Get
 		Set(ByVal Value As Object)
-			' The replacement goes in at the end, so it does not keep the given index. No
-			' ListChanged is raised.
+			' The replacement goes back in at the given index, or at the end when it replaced the
+			' last item. No ListChanged is raised.
 			_DBUserAccountDisplayList.Remove(index + 1)
-			_DBUserAccountDisplayList.Add(Value, k_KEY & CType(Value, DBUserAccountDisplay).DBUserAccountID)
+			If index < _DBUserAccountDisplayList.Count Then
+				_DBUserAccountDisplayList.Add(Value, k_KEY & CType(Value, DBUserAccountDisplay).DBUserAccountID, index + 1)
+			Else
+				_DBUserAccountDisplayList.Add(Value, k_KEY & CType(Value, DBUserAccountDisplay).DBUserAccountID)
+			End If
 		End Set
 	End Property
 
@@ -158,8 +162,8 @@ Public Class DBUserAccountDisplayList
 		NewDBUserAccountDisplay._DBUserAccountID = _NewID
 		_DBUserAccountDisplayList.Add(NewDBUserAccountDisplay, k_KEY & NewDBUserAccountDisplay.DBUserAccountID)
 
-		' Drops whatever sits at position 1 once the new row is in.
-		If IsSingleItemList Then
+		' Drops the row that sat at position 1 before the new row went in.
+		If IsSingleItemList And _DBUserAccountDisplayList.Count > 1 Then
 			_DBUserAccountDisplayList.Remove(1)
 		End If
 
@@ -169,7 +173,7 @@ Public Class DBUserAccountDisplayList
 
 	Public Overloads Function IndexOf(ByVal value As Object) As Integer Implements System.Collections.IList.IndexOf
 		Dim Index As Integer
-		Dim ReturnIndex As Integer
+		Dim ReturnIndex As Integer = -1
 		For Each DBUserAccountDisplay As DBUserAccountDisplay In _DBUserAccountDisplayList
 			Index += 1
 			If DBUserAccountDisplay.Equals(CType(value, DBUserAccountDisplay)) Then
@@ -211,19 +215,21 @@ Public Class DBUserAccountDisplayList
 	End Property
 
 	Public Sub Remove(ByVal value As Object) Implements System.Collections.IList.Remove
-		RemoveAt(IndexOf(value))
+		Dim Index As Integer = IndexOf(value)
+		If Index > -1 Then RemoveAt(Index)
 	End Sub
 
 	Public Sub RemoveAt(ByVal index As Integer) Implements System.Collections.IList.RemoveAt
 		Dim OldDBUserAccountDisplay As DBUserAccountDisplay
 		OldDBUserAccountDisplay = CType(_DBUserAccountDisplayList(index + 1), DBUserAccountDisplay)
-		' The row is not dropped. It is flagged, then taken out and added back under the same key,
-		' which moves it to the end. Count does not change and enumeration still yields it. The
-		' key removal must come first, or the re-add hits a duplicate key.
+		' The row is not dropped. It is flagged, then taken out by position (its ID may have been
+		' edited since it was keyed) and added back under its ID, which moves it to the end. Count
+		' does not change and enumeration still yields it, so bound controls are told of a move.
+		' The removal must come first, or the re-add hits a duplicate key.
 		OldDBUserAccountDisplay.IsRemoved = True
-		_DBUserAccountDisplayList.Remove(k_KEY & OldDBUserAccountDisplay.DBUserAccountID)
+		_DBUserAccountDisplayList.Remove(index + 1)
 		_DBUserAccountDisplayList.Add(OldDBUserAccountDisplay, k_KEY & OldDBUserAccountDisplay.DBUserAccountID)
-		RaiseEvent ListChanged(Me, New ComponentModel.ListChangedEventArgs(ComponentModel.ListChangedType.ItemDeleted, index))
+		RaiseEvent ListChanged(Me, New ComponentModel.ListChangedEventArgs(ComponentModel.ListChangedType.ItemMoved, _DBUserAccountDisplayList.Count - 1, index))
 	End Sub
 
 	Public Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator

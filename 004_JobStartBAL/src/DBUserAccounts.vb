@@ -84,8 +84,8 @@ Public Class DBUserAccount
     End Property
 
     ''' <summary>
-    ''' Unlike the ID setters, the name and security setters leave IsDirty as it is. Save only sends
-    ''' an update when IsDirty is True.
+    ''' Like the ID setters, the name and security setters mark the account dirty when the value
+    ''' changes. Save only sends an update when IsDirty is True.
     ''' </summary>
     Public Overridable Property DBAccountName() As String
         Get
@@ -94,6 +94,7 @@ Public Class DBUserAccount
         Set(ByVal value As String)
             If Me.DBAccountName <> value Then
                 _DBAccountName = value
+                _IsDirty = True
             End If
         End Set
     End Property
@@ -107,6 +108,7 @@ Public Class DBUserAccount
             ' still counts as a change and is stored.
             If Not Object.Equals(Me.Security_1, value) Then
                 _Security_1 = value
+                _IsDirty = True
             End If
         End Set
     End Property
@@ -118,6 +120,7 @@ Public Class DBUserAccount
         Set(ByVal value As Byte())
             If Not Object.Equals(Me.Security_2, value) Then
                 _Security_2 = value
+                _IsDirty = True
             End If
         End Set
     End Property
@@ -129,6 +132,7 @@ Public Class DBUserAccount
         Set(ByVal value As Byte())
             If Not Object.Equals(Me.Security_3, value) Then
                 _Security_3 = value
+                _IsDirty = True
             End If
         End Set
     End Property
@@ -140,6 +144,7 @@ Public Class DBUserAccount
         Set(ByVal value As Integer)
             If Me.Security_4 <> value Then
                 _Security_4 = value
+                _IsDirty = True
             End If
         End Set
     End Property
@@ -236,20 +241,20 @@ Public Class DBUserAccount
         Dim blnRtnValue As Boolean = True
         Try
             If Me.Validate Then
-                ' Only one action runs per call. New wins over removed, and removed wins over
-                ' dirty.
-                If _IsNew Then
-                    _DalDBUserAccount.Insert(_DBUserAccountID, _JobId, _ServerID, _DatabaseId, _DBAccountName, _Security_1, _Security_2, _Security_3, _Security_4)
+                ' Only one action runs per call. Removed wins over new and dirty, and a new row
+                ' that was removed before it was ever stored is not written at all.
+                If _IsNew And Not _IsRemoved Then
+                    _DalDBUserAccount.Insert(trn, _DBUserAccountID, _JobId, _ServerID, _DatabaseId, _DBAccountName, _Security_1, _Security_2, _Security_3, _Security_4)
                     ' The event is raised only after the data layer call returns. An exception
                     ' skips it and lands in the Catch.
                     OnDataChanged(_DBUserAccountID, DataChangedEventsArgs.ChangeType.Inserted)
                     ' After this, the next Save of the same object takes the update branch.
                     _IsNew = False
-                ElseIf _IsRemoved Then
-                    _DalDBUserAccount.Delete(_DBUserAccountID, _JobId, _ServerID, _DatabaseId)
+                ElseIf _IsRemoved And Not _IsNew Then
+                    _DalDBUserAccount.Delete(trn, _DBUserAccountID, _JobId, _ServerID, _DatabaseId)
                     OnDataChanged(_DBUserAccountID, DataChangedEventsArgs.ChangeType.Deleted)
-                ElseIf _IsDirty Then
-                    _DalDBUserAccount.Update(_DBUserAccountID, _JobId, _ServerID, _DatabaseId, _DBAccountName, _Security_1, _Security_2, _Security_3, _Security_4)
+                ElseIf _IsDirty And Not _IsRemoved Then
+                    _DalDBUserAccount.Update(trn, _DBUserAccountID, _JobId, _ServerID, _DatabaseId, _DBAccountName, _Security_1, _Security_2, _Security_3, _Security_4)
                     OnDataChanged(_DBUserAccountID, DataChangedEventsArgs.ChangeType.Updated)
                 End If
                 ' This is cleared after any valid call, even when no branch wrote anything.
@@ -295,18 +300,18 @@ Public Class DBUserAccount
         Try
             rdr = _DalDBUserAccount.GetDataReader(ID, JobID, ServerID, DatabaseID)
             If rdr.Read() Then
-                _IsNew = False
                 _DBUserAccountID = rdr.GetInt32(0)
                 _JobId = rdr.GetInt32(1)
                 _ServerID = rdr.GetInt32(2)
                 _DatabaseId = rdr.GetInt32(3)
                 _DBAccountName = rdr.GetString(4)
-                ' DBNull cannot convert to Byte(), so a null column throws into the Catch. The
-                ' fields read before it stay set, and IsNew is already False.
+                ' A column that fails to convert throws into the Catch. The fields read before it
+                ' stay set, but IsNew is cleared only once the whole row has been read.
                 _Security_1 = rdr.GetValue(5)
                 _Security_2 = rdr.GetValue(6)
                 _Security_3 = rdr.GetValue(7)
                 _Security_4 = rdr.GetInt32(8)
+                _IsNew = False
             End If
         Catch ex As Exception
             MsgBox("Unalbe to load database information for DB user accounts.", MsgBoxStyle.Information, "Database error")
@@ -468,12 +473,16 @@ Public Class DBUserAccountList
 			Return _DBUserAccountList.Item(index + 1)
 		End Get
 		Set(ByVal Value As Object)
-			' The replacement is appended at the end, not put back at index. The events report a
-			' delete at index and an add at the last position.
+			' The replacement is put back at index: before the item that moved up into its place,
+			' or at the end when it replaced the last. The events report a delete and an add there.
 			_DBUserAccountList.Remove(index + 1)
-			_DBUserAccountList.Add(Value, k_KEY & CType(Value, DBUserAccount).DBUserAccountID)
+			If index < _DBUserAccountList.Count Then
+				_DBUserAccountList.Add(Value, k_KEY & CType(Value, DBUserAccount).DBUserAccountID, index + 1)
+			Else
+				_DBUserAccountList.Add(Value, k_KEY & CType(Value, DBUserAccount).DBUserAccountID)
+			End If
 			RaiseEvent ListChanged(Me, New ListChangedEventArgs(ListChangedType.ItemDeleted, index))
-			RaiseEvent ListChanged(Me, New ListChangedEventArgs(ListChangedType.ItemAdded, _DBUserAccountList.Count - 1))
+			RaiseEvent ListChanged(Me, New ListChangedEventArgs(ListChangedType.ItemAdded, index))
 		End Set
 	End Property
 
@@ -491,8 +500,8 @@ Public Class DBUserAccountList
 		_NewID = _NewID - 1
 		oDBUserAccount._DBUserAccountID = _NewID
 		_DBUserAccountList.Add(oDBUserAccount, k_KEY & oDBUserAccount.DBUserAccountID)
-		If Me.IsSingleItemList Then
-			' This removes position 1, which is whatever item is first in the collection.
+		If Me.IsSingleItemList And _DBUserAccountList.Count > 1 Then
+			' This removes position 1, the item that was there before the new one.
 			_DBUserAccountList.Remove(1) 'remove the 'blank' item
 		End If
 		RaiseEvent ListChanged(Me, New ListChangedEventArgs(ListChangedType.ItemAdded, _DBUserAccountList.Count - 1))
@@ -500,8 +509,7 @@ Public Class DBUserAccountList
 	End Function
 
 	''' <summary>
-	''' When value is not found, the function ends without a Return and gives 0, the first item's
-	''' index. Remove then acts on that item.
+	''' When value is not found, the function gives -1, and Remove leaves the list as it is.
 	''' </summary>
 	Public Function IndexOf(ByVal value As Object) As Integer Implements System.Collections.IList.IndexOf
 		Dim i As Integer
@@ -513,6 +521,7 @@ Public Class DBUserAccountList
 				Return i - 1
 			End If
 		Next
+		Return -1
 	End Function
 
 	Public ReadOnly Property Count() As Integer Implements System.Collections.IList.Count
@@ -546,18 +555,21 @@ Public Class DBUserAccountList
 	End Property
 
 	Public Sub Remove(ByVal value As Object) Implements System.Collections.IList.Remove
-		RemoveAt(IndexOf(value))
+		Dim index As Integer = IndexOf(value)
+		If index > -1 Then RemoveAt(index)
 	End Sub
 
 	Public Sub RemoveAt(ByVal index As Integer) Implements System.Collections.IList.RemoveAt
 		Dim objDBUserAccount As DBUserAccount
 		' The item is not dropped. It is moved to the end with IsRemoved set, so Count and
-		' enumeration still include it and a later Save can delete it.
+		' enumeration still include it and a later Save can delete it. It is taken out by
+		' position, since its ID may have been edited since it was keyed, and bound controls are
+		' told of the move.
 		objDBUserAccount = _DBUserAccountList.Item(index + 1)
 		objDBUserAccount.IsRemoved = True
-		_DBUserAccountList.Remove(k_KEY & objDBUserAccount.DBUserAccountID)
+		_DBUserAccountList.Remove(index + 1)
 		_DBUserAccountList.Add(objDBUserAccount, k_KEY & objDBUserAccount.DBUserAccountID)
-		RaiseEvent ListChanged(Me, New ListChangedEventArgs(ListChangedType.ItemDeleted, index))
+		RaiseEvent ListChanged(Me, New ListChangedEventArgs(ListChangedType.ItemMoved, _DBUserAccountList.Count - 1, index))
 	End Sub
 
 	Public Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator

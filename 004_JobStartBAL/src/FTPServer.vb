@@ -289,19 +289,20 @@ Public Class FTPServer
 			' Validation runs for deletes too, so a record with no ID or names cannot be deleted
 			' through Save.
 			If Validate() Then
-				' Checks run in the order new, removed, dirty, and only the first that holds is
-				' written. The raw, untrimmed fields go to the database.
-				If _IsNew Then
-					_DalFTPServer.Insert(_FTPServerID, _AppId, _ServerID, _FTPHostCommonName, _FTPHostFullName, _FTPHostSuffix, _FTPUserName, _FTPSecurity_1, _FTPSecurity_2, _FTPSecurity_3, _FTPSecurity_4, _FTPLocationSubDirectory)
+				' Only one of insert, delete and update runs. Removed wins over new and dirty, and a
+				' new record removed before it was ever stored is not written at all. The raw,
+				' untrimmed fields go to the database.
+				If _IsNew And Not _IsRemoved Then
+					_DalFTPServer.Insert(trn, _FTPServerID, _AppId, _ServerID, _FTPHostCommonName, _FTPHostFullName, _FTPHostSuffix, _FTPUserName, _FTPSecurity_1, _FTPSecurity_2, _FTPSecurity_3, _FTPSecurity_4, _FTPLocationSubDirectory)
 					' Raised only after the database call returns, so a failed write sends no
 					' notice. IsNew is cleared only once the insert succeeds.
 					OnDataChanged(_FTPServerID, JobStart.BLC.DataChangedEventsArgs.ChangeType.Inserted)
 					_IsNew = False
-				ElseIf _IsRemoved Then
-					_DalFTPServer.Delete(_FTPServerID)
+				ElseIf _IsRemoved And Not _IsNew Then
+					_DalFTPServer.Delete(trn, _FTPServerID)
 					OnDataChanged(_FTPServerID, JobStart.BLC.DataChangedEventsArgs.ChangeType.Deleted)
-				ElseIf _IsDirty Then
-					_DalFTPServer.Update(_FTPServerID, _AppId, _ServerID, _FTPHostCommonName, _FTPHostFullName, _FTPHostSuffix, _FTPUserName, _FTPSecurity_1, _FTPSecurity_2, _FTPSecurity_3, _FTPSecurity_4, _FTPLocationSubDirectory)
+				ElseIf _IsDirty And Not _IsRemoved Then
+					_DalFTPServer.Update(trn, _FTPServerID, _AppId, _ServerID, _FTPHostCommonName, _FTPHostFullName, _FTPHostSuffix, _FTPUserName, _FTPSecurity_1, _FTPSecurity_2, _FTPSecurity_3, _FTPSecurity_4, _FTPLocationSubDirectory)
 					OnDataChanged(_FTPServerID, JobStart.BLC.DataChangedEventsArgs.ChangeType.Updated)
 				End If
 				' Cleared after any branch, even when nothing was written.
@@ -359,9 +360,8 @@ Public Class FTPServer
 			Rdr = _DalFTPServer.GetDataReader(FTPServerID)
 			' With no matching row, the fields and the IsNew flag keep their current values.
 			If Rdr.Read Then
-				' IsNew is cleared before the columns are read. A NULL partway through throws, and
-				' Save would then update using partly loaded fields.
-				_IsNew = False
+				' IsNew is cleared only after every column has been read, so a failure partway
+				' through leaves it as it was and Save does not update with partly loaded fields.
 				_FTPServerID = Rdr.GetInt32(0)
 				' 1 is App ID
 				_AppId = Rdr.GetInt32(1)
@@ -377,6 +377,7 @@ Public Class FTPServer
 				_FTPSecurity_4 = Rdr.GetInt32(10)
 				' The password text is not set here; only the stored security fields are loaded.
 				_FTPLocationSubDirectory = Rdr.GetString(11)
+				_IsNew = False
 			End If
 		Catch ex As Exception
 			MsgBox("Unable to load database information for FTP Servers.", MsgBoxStyle.Information, "Database error")

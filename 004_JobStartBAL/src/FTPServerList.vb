@@ -226,12 +226,16 @@ Public Class FTPServerList
             Return _FTPServerList(index + 1) ' Collections start at 1, not 0
         End Get
         Set(ByVal Value As Object)
-            ' The replacement is appended, not put back at index, so later items move up one
-            ' place. The two events report exactly that delete and add.
+            ' The replacement is put back at index, or at the end when it replaced the last item.
+            ' The two events report that delete and add.
             _FTPServerList.Remove(index + 1) 'Collections start at 1, not 0
-            _FTPServerList.Add(Value, k_KEY & DirectCast(Value, FTPServer).FTPServerID)
+            If index < _FTPServerList.Count Then
+                _FTPServerList.Add(Value, k_KEY & DirectCast(Value, FTPServer).FTPServerID, index + 1)
+            Else
+                _FTPServerList.Add(Value, k_KEY & DirectCast(Value, FTPServer).FTPServerID)
+            End If
             RaiseEvent ListChanged(Me, New System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemDeleted, index))
-            RaiseEvent ListChanged(Me, New System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemAdded, _FTPServerList.Count - 1))
+            RaiseEvent ListChanged(Me, New System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemAdded, index))
         End Set
     End Property
     ''' <summary>
@@ -256,14 +260,15 @@ Public Class FTPServerList
         'Defining the odjApplication and ExistingApp as instances of the FTPserver class and checking to see if an ID can be found.
         Dim odjApplication As New FTPServer
         Dim ExistingApp As FTPServer
-        'Taking the last object inside the list.
-        odjApplication = _FTPServerList(_FTPServerList.Count)
-        'Checking to see if the ID is below 0.
-        If odjApplication.FTPServerID < 0 Then
-            ' If the last item has a negative ID, as given by AddNew, it is dropped before another
-            ' is added, so at most one such item sits at the end. The list must not be empty here,
-            ' since the last item is read first.
-            _FTPServerList.Remove(k_KEY & odjApplication.FTPServerID)
+        'Taking the last object inside the list, when there is one.
+        If _FTPServerList.Count > 0 Then
+            odjApplication = _FTPServerList(_FTPServerList.Count)
+            'Checking to see if the ID is below 0.
+            If odjApplication.FTPServerID < 0 Then
+                ' If the last item has a negative ID, as given by AddNew, it is dropped before
+                ' another is added, so at most one such item sits at the end.
+                _FTPServerList.Remove(k_KEY & odjApplication.FTPServerID)
+            End If
         End If
         ExistingApp = New FTPServer
         'Defines the new ID to be imediatly one less than the one found and then will be available in the database.
@@ -271,7 +276,7 @@ Public Class FTPServerList
         ExistingApp._FTPServerID = _NewID
         'Add it back in the list'
         _FTPServerList.Add(ExistingApp, k_KEY & ExistingApp.FTPServerID)
-        If Me.IsSingleItemList Then
+        If Me.IsSingleItemList And _FTPServerList.Count > 1 Then
             _FTPServerList.Remove(1)
         End If
         'Defining the ListChanged Event
@@ -296,6 +301,8 @@ Public Class FTPServerList
                 Return lCount - 1
             End If
         Next
+        ' Not in the list.
+        Return -1
     End Function
     ''' <summary>
     ''' The count of items inside the list that is being used.
@@ -361,8 +368,10 @@ Public Class FTPServerList
     ''' <param name="value">The value to remove</param>
     ''' <remarks></remarks>
     Public Sub Remove(ByVal value As Object) Implements System.Collections.IList.Remove
-        ' Removal goes through RemoveAt, so it behaves the same way as that method.
-        RemoveAt(IndexOf(value))
+        ' Removal goes through RemoveAt, so it behaves the same way as that method. A value that is
+        ' not in the list leaves the list as it is.
+        Dim lIndex As Int32 = IndexOf(value)
+        If lIndex > -1 Then RemoveAt(lIndex)
     End Sub
     ''' <summary>
     ''' Removes an item at a certain index within the list.
@@ -374,12 +383,13 @@ Public Class FTPServerList
         oFTPSrvr = _FTPServerList(index + 1) ' Collections start at 1, not 0
         ' Items are not taken out. The item is flagged IsRemoved and moved to the end, so code
         ' that saves the list can still reach it. Count therefore still includes removed items.
+        ' It is taken out by position, since its ID may have been edited since it was keyed.
         oFTPSrvr.IsRemoved = True
-        _FTPServerList.Remove(k_KEY & oFTPSrvr.FTPServerID)
+        _FTPServerList.Remove(index + 1)
         _FTPServerList.Add(oFTPSrvr, k_KEY & oFTPSrvr.FTPServerID)
-        ' ItemDeleted tells bound controls the row left its old index, even though the object is
-        ' still held at the end.
-        RaiseEvent ListChanged(Me, New System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemDeleted, index))
+        ' ItemMoved tells bound controls the row left its old index for the end, where the object
+        ' is still held.
+        RaiseEvent ListChanged(Me, New System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemMoved, _FTPServerList.Count - 1, index))
     End Sub
     ''' <summary>
     ''' Returns an enumarator that can iteratre this collection.

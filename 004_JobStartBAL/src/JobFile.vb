@@ -180,21 +180,22 @@ Public Class JobFile
         Try
             If Me.Validate Then
 
-                ' Only one action runs per call, checked in this order: insert for a new row, else
-                ' delete for a removed row, else update for a changed row.
-                If Me._IsNew Then
+                ' Only one action runs per call: insert for a new row, delete for a removed row,
+                ' update for a changed row. Removed wins, and a new row removed before it was ever
+                ' stored is not written at all.
+                If Me._IsNew And Not Me._IsRemoved Then
                     'Executing insert method and then pass on the data values to the DAL.
-                    Me._DalJobFile.Insert(Me._JobId, Me._ServerID, Me._DatabaseId, Me._FileID, Me._FTPServerId)
+                    Me._DalJobFile.Insert(trn, Me._JobId, Me._ServerID, Me._DatabaseId, Me._FileID, Me._FTPServerId)
                     ' Once the row is inserted, later saves of this object go to the delete or
                     ' update branches.
                     Me._IsNew = False
-                ElseIf Me._IsRemoved Then
+                ElseIf Me._IsRemoved And Not Me._IsNew Then
                     'If the file has been removed form the database delete it.
-                    Me._DalJobFile.Delete(Me._JobId, Me._ServerID, Me._DatabaseId, Me._FileID, Me._FTPServerId)
-                ElseIf Me._IsDirty Then
+                    Me._DalJobFile.Delete(trn, Me._JobId, Me._ServerID, Me._DatabaseId, Me._FileID, Me._FTPServerId)
+                ElseIf Me._IsDirty And Not Me._IsRemoved Then
                     ' The dirty flag below is cleared only after the DAL call returns, so a failed
                     ' write leaves it set and leaves IsNew as it was.
-                    Me._DalJobFile.Update(Me._JobId, Me._ServerID, Me._DatabaseId, Me._FileID, Me._FTPServerId)
+                    Me._DalJobFile.Update(trn, Me._JobId, Me._ServerID, Me._DatabaseId, Me._FileID, Me._FTPServerId)
                 End If
                 'When checks have been made, set the flag back to false.
                 'To prevent from constant updating.
@@ -247,16 +248,17 @@ Public Class JobFile
             ' Only the first row is read. With no match the fields keep their values and IsNew
             ' stays as it was.
             If oRdr.Read Then
-                Me._IsNew = False
                 'Setting tghe fields that are assoicated to the form.'
                 Me._JobId = CType(oRdr.GetInt32(0), Integer)
                 Me._ServerID = CType(oRdr.GetInt32(1), Integer)
                 Me._DatabaseId = CType(oRdr.GetInt32(2), Integer)
                 ' Columns 3 and 4 go through GetValue and CType, so any value convertible to
-                ' Integer is accepted. A NULL cannot be converted and ends the load in the Catch,
-                ' and the fields already set keep their new values.
+                ' Integer is accepted. A value that cannot be converted ends the load in the Catch,
+                ' and the fields already set keep their new values, but IsNew is only cleared
+                ' once the whole row has been read.
                 Me._FileID = CType(oRdr.GetValue(3), Integer)
                 Me._FTPServerId = CType(oRdr.GetValue(4), Integer)
+                Me._IsNew = False
             End If
         Catch ex As Exception
             MsgBox("Unalbe to load database information for Job Files.", MsgBoxStyle.Information, "Database error")

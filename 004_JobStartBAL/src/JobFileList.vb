@@ -146,15 +146,18 @@ Public Class JobFileList
             Return _JobFileList.Item(index + 1)
         End Get
         Set(ByVal Value As Object)
-            ' The replacement is appended, not put back at index. A set on index 0 of 3 items
-            ' moves the new value to index 2, which is why Deleted and Added are raised
-            ' separately.
+            ' The replacement is put back at index, or at the end when it replaced the last item.
+            ' Deleted and Added are raised for that index.
             _JobFileList.Remove(index + 1)
             With CType(Value, JobFile)
-                _JobFileList.Add(Value, k_KEY & .JobId)
+                If index < _JobFileList.Count Then
+                    _JobFileList.Add(Value, k_KEY & .JobId, index + 1)
+                Else
+                    _JobFileList.Add(Value, k_KEY & .JobId)
+                End If
             End With
             RaiseEvent ListChanged(Me, New ListChangedEventArgs(ListChangedType.ItemDeleted, index))
-            RaiseEvent ListChanged(Me, New ListChangedEventArgs(ListChangedType.ItemAdded, _JobFileList.Count - 1))
+            RaiseEvent ListChanged(Me, New ListChangedEventArgs(ListChangedType.ItemAdded, index))
         End Set
     End Property
 
@@ -169,13 +172,15 @@ Public Class JobFileList
     End Property
 
     Public Function AddNew() As Object Implements System.ComponentModel.IBindingList.AddNew
-        ' Create a new job file and add it to the collection.
+        ' Create a new job file and add it to the collection. It takes the next negative job id,
+        ' so each new row has a key of its own until a real JobId is set.
         Dim nJobFile As New JobFile
         _NewID -= 1
+        nJobFile._JobId = _NewID
         _JobFileList.Add(nJobFile, k_KEY & nJobFile.JobId)
 
-        ' In single-item mode the entry at position 1 is dropped after the add.
-        If Me.IsSingleItemList Then
+        ' In single-item mode the entry that was at position 1 before the add is dropped.
+        If Me.IsSingleItemList And _JobFileList.Count > 1 Then
             _JobFileList.Remove(1)
         End If
 
@@ -186,8 +191,7 @@ Public Class JobFileList
     End Function
 
     ''' <summary>
-    ''' The position is found by JobFile.Equals. With no match the loop ends without Return, so the
-    ''' function yields 0.
+    ''' The position is found by JobFile.Equals. With no match the function yields -1.
     ''' </summary>
     Public Function IndexOf(ByVal value As Object) As Integer Implements System.Collections.IList.IndexOf
         Dim i As Integer
@@ -198,6 +202,7 @@ Public Class JobFileList
                 Return i - 1
             End If
         Next
+        Return -1
     End Function
 
     ReadOnly Property Count() As Integer Implements System.Collections.ICollection.Count
@@ -238,19 +243,21 @@ Public Class JobFileList
     End Property
 
     Public Sub Remove(ByVal value As Object) Implements System.Collections.IList.Remove
-        RemoveAt(Me.IndexOf(value))
+        Dim i As Integer = Me.IndexOf(value)
+        If i > -1 Then RemoveAt(i)
     End Sub
 
     ''' <summary>
-    ''' The item is flagged IsRemoved, then removed and re-added under the same key. It stays in the
-    ''' collection at the end, so Count does not drop.
+    ''' The item is flagged IsRemoved, then removed by position (its JobId may have been edited
+    ''' since it was keyed) and re-added under its JobId. It stays in the collection at the end, so
+    ''' Count does not drop, and bound controls are told it moved there.
     ''' </summary>
     Public Sub RemoveAt(ByVal index As Integer) Implements System.Collections.IList.RemoveAt
         Dim Jp As JobFile = _JobFileList.Item(index + 1)
         Jp.IsRemoved = True
-        _JobFileList.Remove(k_KEY & Jp.JobId)
+        _JobFileList.Remove(index + 1)
         _JobFileList.Add(Jp, k_KEY & Jp.JobId)
-        RaiseEvent ListChanged(Me, New ListChangedEventArgs(ListChangedType.ItemDeleted, index))
+        RaiseEvent ListChanged(Me, New ListChangedEventArgs(ListChangedType.ItemMoved, _JobFileList.Count - 1, index))
     End Sub
 
     Public Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator

@@ -18,10 +18,9 @@ Public Class DataChangedEventsArgs
 	Private _Change As ChangeType
 
 	''' <summary>
-	''' Only the ID and change kind come from the caller. _BE is copied from BE, which still holds
-	''' Nothing at this point.
+	''' The ID and change kind come from the caller, and so does the changed entity, when given.
 	''' </summary>
-	Public Sub New(ByVal ID As Integer, ByVal Change As ChangeType)
+	Public Sub New(ByVal ID As Integer, ByVal Change As ChangeType, Optional ByVal BE As BaseEntity = Nothing)
 		_BE = BE
 		_ID = ID
 		_Change = Change
