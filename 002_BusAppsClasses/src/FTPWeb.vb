@@ -50,7 +50,7 @@ Public Class FTPWeb
     End Property
     Public WriteOnly Property PutOrGet() As String
         Set(ByVal Value As String)
-            GetOrPut = Trim(Value)
+            GetOrPut = LCase(Trim(Value))
         End Set
     End Property
     Function PerformFTP() As Boolean
@@ -73,7 +73,7 @@ Public Class FTPWeb
         i = InStrRev(ClientPathFileName(0), "\") - 1
         iCount = InStrRev(ClientPathFileName(0), "\") + 1
         sPath = Left(ClientPathFileName(0), i)
-        sPathNoDrive = Mid(ClientPathFileName(0), 4, i - 3)
+        sPathNoDrive = Mid(ClientPathFileName(0), 4, Math.Max(i - 3, 0))
 
         For iX = 0 To ClientFileCount - 1
             sClientFileName(iX) = Microsoft.VisualBasic.Right(ClientPathFileName(iX), ClientPathFileName(iX).Length - iCount + 1)

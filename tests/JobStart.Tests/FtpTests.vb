@@ -67,7 +67,8 @@ Public Class FtpTests
         Dim bytes As Byte() = Content("web put")
         File.WriteAllBytes(Path.Combine(ClientFolder, "web-put.txt"), bytes)
         File.Delete(Path.Combine(ServerFolder, "web-put-remote.txt"))
-        Assert.True(ByWebRequest("put", "web-put.txt", "web-put-remote.txt"))
+        ' Upper case, as the class's own notes ask.
+        Assert.True(ByWebRequest("PUT", "web-put.txt", "web-put-remote.txt"))
         Assert.Equal(bytes, File.ReadAllBytes(Path.Combine(ServerFolder, "web-put-remote.txt")))
 
         ' No server there: the client file is closed all the same.
@@ -82,6 +83,17 @@ Public Class FtpTests
         File.Delete(Path.Combine(ClientFolder, "web-get.txt"))
         Assert.True(ByWebRequest("get", "web-get.txt", "web-get-remote.txt"))
         Assert.Equal(bytes, File.ReadAllBytes(Path.Combine(ClientFolder, "web-get.txt")))
+
+        ' A client file in the root, as in D:\filename.
+        Dim ftp As New FTPWeb With {.FTPServer = "127.0.0.1:2121", .FTPUsrName = "ftpuser",
+            .FTPUsrPassword = "ftp#pass1", .FTPFolderPath = "transfer",
+            .ClntFileName = "/.\web-get-root.txt", .FTPFileName = "web-get-remote.txt", .PutOrGet = "get"}
+        Try
+            Assert.True(ftp.PerformFTP())
+            Assert.Equal(bytes, File.ReadAllBytes("/web-get-root.txt"))
+        Finally
+            File.Delete("/web-get-root.txt")
+        End Try
     End Sub
 
 End Class
