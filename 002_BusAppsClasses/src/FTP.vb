@@ -148,7 +148,6 @@ Public Class FTP
         Dim i As Integer
         Dim iCount As Integer
         Dim p As Process
-        Dim ExitCode As Integer
         Dim Drive As String
 
         ReDim sClientFileName(ClientFileCount - 1) : ReDim sFTPFileName(FTPServerFileCount - 1)
@@ -168,7 +167,7 @@ Public Class FTP
         'now create BATCH file in proper directory
         If p Is Nothing Then
             'process was never created
-            ExitCode = CreateBatchFile(Drive, sPathNoDrive)
+            CreateBatchFile(Drive, sPathNoDrive)
             FTPInfo.WorkingDirectory = sPath
             FTPInfo.FileName = "ftp"
             FTPInfo.Arguments = "-s:" + _BatFileName
@@ -179,7 +178,7 @@ Public Class FTP
             p.WaitForExit()
             File.Delete(sPath + "\" + _BatFileName)
         ElseIf p.HasExited = True Then
-            ExitCode = CreateBatchFile(Drive, sPathNoDrive)
+            CreateBatchFile(Drive, sPathNoDrive)
             FTPInfo.WorkingDirectory = sPath
             FTPInfo.FileName = "ftp"
             FTPInfo.Arguments = "-s:" + _BatFileName
@@ -196,32 +195,30 @@ Public Class FTP
     End Function
     Private Function CreateBatchFile(ByVal sDrive As String, ByVal sPathNoDrive As String) As Integer
         Dim iX As Integer
-        Dim iFTPLineNumber As Integer
-        Dim iUserInputNumber As Integer
+        Dim iFileNumber As Integer
         Dim sPutOrGet As String
-        iFTPLineNumber = FreeFile()
-        iUserInputNumber = FreeFile()
-        FileOpen(iUserInputNumber, sDrive + "\" + sPathNoDrive + "\" + _BatFileName, OpenMode.Output, OpenAccess.Write, OpenShare.LockRead)
-        PrintLine(iFTPLineNumber, "open " + _FTPHostFullName)
-        PrintLine(iFTPLineNumber, _FTPUserName)
-        PrintLine(iFTPLineNumber, _FTPUserPassword)
+        iFileNumber = FreeFile()
+        FileOpen(iFileNumber, sDrive + "\" + sPathNoDrive + "\" + _BatFileName, OpenMode.Output, OpenAccess.Write, OpenShare.LockRead)
+        PrintLine(iFileNumber, "open " + _FTPHostFullName)
+        PrintLine(iFileNumber, _FTPUserName)
+        PrintLine(iFileNumber, _FTPUserPassword)
         If Trim(_FTPFolderPath) <> "" Then
-            PrintLine(iFTPLineNumber, "cd " + _FTPFolderPath)
+            PrintLine(iFileNumber, "cd " + _FTPFolderPath)
         End If
         For iX = 0 To ClientFileCount - 1
             sPutOrGet = LCase(_GetOrPut(iX))
             If sPutOrGet = "put" Then
-                PrintLine(iFTPLineNumber, "put """ + sClientFileName(iX) + """ """ + sFTPFileName(iX) + """ ")
+                PrintLine(iFileNumber, "put """ + sClientFileName(iX) + """ """ + sFTPFileName(iX) + """ ")
             ElseIf sPutOrGet = "get" Then
-                PrintLine(iFTPLineNumber, "get """ + sFTPFileName(iX) + """ """ + sClientFileName(iX) + """ ")
+                PrintLine(iFileNumber, "get """ + sFTPFileName(iX) + """ """ + sClientFileName(iX) + """ ")
             ElseIf sPutOrGet = "delete" Then
-                PrintLine(iFTPLineNumber, "delete " + """" + sFTPFileName(iX) + """ ")
+                PrintLine(iFileNumber, "delete " + """" + sFTPFileName(iX) + """ ")
             End If
         Next
-        PrintLine(iFTPLineNumber, "close")
-        PrintLine(iFTPLineNumber, "quit")
-        FileClose(iFTPLineNumber)
-        Return iFTPLineNumber
+        PrintLine(iFileNumber, "close")
+        PrintLine(iFileNumber, "quit")
+        FileClose(iFileNumber)
+        Return iFileNumber
     End Function
 
 End Class

@@ -65,7 +65,6 @@ Public Class FTPWeb
         Dim sPathNoDrive As String
         Dim sPath As String
         Dim ftpResponse As FtpWebResponse
-        Dim ftpStatusMessage As String
 
         ReDim sClientFileName(ClientFileCount - 1) : ReDim sFTPFileName(FTPServerFileCount - 1)
 
@@ -131,7 +130,6 @@ Public Class FTPWeb
             reqStream.Close()
 
             ftpResponse = CType(ftpReq.GetResponse(), FtpWebResponse)
-            ftpStatusMessage = ftpResponse.StatusDescription
             ftpResponse.Close()
             '*****IMPORTANT*****
             'when using your filename in the folder for the stream use ONLY your file name, path and drive do not allow any spaces in the file name

@@ -29,22 +29,22 @@ Public Class Encryption
 
     Public Function Encrypt() As String
 
-        Dim MyTextBytes() As Integer, i As Integer, s As String
-        Dim ByteReturn() As Char
+        Dim ShiftedCodes() As Integer, i As Integer, s As String
+        Dim ShiftedChars() As Char
 
         Dim chars() As Char = TextToEncrypt_Priv.ToCharArray
 
 
-        ReDim MyTextBytes(chars.Length - 1)
-        ReDim ByteReturn(chars.Length - 1)
+        ReDim ShiftedCodes(chars.Length - 1)
+        ReDim ShiftedChars(chars.Length - 1)
         s = ""
 
         If chars.Length > 0 Then
 
             For i = 0 To chars.Length - 1
-                MyTextBytes(i) = AscW(chars(chars.Length - 1 - i)) + i
-                ByteReturn(i) = ChrW(MyTextBytes(i))
-                s = s & ByteReturn(i)
+                ShiftedCodes(i) = AscW(chars(chars.Length - 1 - i)) + i
+                ShiftedChars(i) = ChrW(ShiftedCodes(i))
+                s = s & ShiftedChars(i)
             Next i
 
         End If
@@ -53,13 +53,13 @@ Public Class Encryption
     End Function
 
     Public Function Decrypt() As String
-        Dim MyTextBytes() As Integer, ByteReturn() As Char
+        Dim ShiftedCodes() As Integer, ShiftedChars() As Char
         Dim len As Integer, i As Integer, s As String
 
         Dim chars As Char() = CType(RTrim(New String(TextToDecrypt_Priv.ToCharArray)), Char())
 
-        ReDim MyTextBytes(chars.Length - 1)
-        ReDim ByteReturn(chars.Length - 1)
+        ReDim ShiftedCodes(chars.Length - 1)
+        ReDim ShiftedChars(chars.Length - 1)
         s = ""
 
         If chars.Length > 0 Then
@@ -67,9 +67,9 @@ Public Class Encryption
             len = chars.Length - 1
             For i = 0 To chars.Length - 1
 
-                MyTextBytes(i) = AscW(chars((chars.Length - 1) - i)) - len
-                ByteReturn(i) = ChrW(MyTextBytes(i))
-                s = s & ByteReturn(i)
+                ShiftedCodes(i) = AscW(chars((chars.Length - 1) - i)) - len
+                ShiftedChars(i) = ChrW(ShiftedCodes(i))
+                s = s & ShiftedChars(i)
                 len = len - 1
             Next i
 
