@@ -19,7 +19,7 @@ Public Class DBUserAccountDisplays
     ''' <returns>DBUserAccountDisplays</returns>
     Public Overridable Function GetDataReader() As IDataReader
 
-        GetDataReader = DBHelper.ExecuteReader(DBHelper.DBCommand("up_vwDBUserAccountDisplays_select"), "DBUserAccountDisplays")
+        GetDataReader = DBHelper.ExecuteReader(DBHelper.DBCommand(k_up_vwDBUserAccountDisplays_select), "DBUserAccountDisplays")
 
     End Function
 

@@ -24,7 +24,7 @@ Public Class DBUserAccounts
 
             Dim cmd As DbCommand = DatabaseManager.SQLServer.GetStoredProcCommand("up_tblDBUserAccounts_insert")
             With DatabaseManager.SQLServer
-                .AddParameter(cmd, "@Return_Value", DbType.Int32, 4, ParameterDirection.ReturnValue, True, CType(0, Byte), CType(0, Byte), String.Empty, DataRowVersion.Default, Nothing)
+                .AddParameter(cmd, "@Return_Value", DbType.Int32, 4, ParameterDirection.ReturnValue, True, 0, 0, String.Empty, DataRowVersion.Default, Nothing)
 
                 .AddInParameter(cmd, "DBUserAccountID", DbType.Int32, DBUserAccountID)
                 .AddInParameter(cmd, "JobId", DbType.Int32, JobId)
@@ -64,7 +64,7 @@ Public Class DBUserAccounts
 
             Dim cmd As DbCommand = DatabaseManager.SQLServer.GetStoredProcCommand("up_tblDBUserAccounts_update")
             With DatabaseManager.SQLServer
-                .AddParameter(cmd, "@Return_Value", DbType.Int32, 4, ParameterDirection.ReturnValue, True, CType(0, Byte), CType(0, Byte), String.Empty, DataRowVersion.Default, Nothing)
+                .AddParameter(cmd, "@Return_Value", DbType.Int32, 4, ParameterDirection.ReturnValue, True, 0, 0, String.Empty, DataRowVersion.Default, Nothing)
 
                 .AddInParameter(cmd, "DBUserAccountID", DbType.Int32, DBUserAccountID)
                 .AddInParameter(cmd, "JobId", DbType.Int32, JobId)
@@ -102,7 +102,7 @@ Public Class DBUserAccounts
 
             Dim cmd As DbCommand = DatabaseManager.SQLServer.GetStoredProcCommand("up_tblDBUserAccounts_delete")
             With DatabaseManager.SQLServer
-                .AddParameter(cmd, "@Return_Value", DbType.Int32, 4, ParameterDirection.ReturnValue, True, CType(0, Byte), CType(0, Byte), String.Empty, DataRowVersion.Default, Nothing)
+                .AddParameter(cmd, "@Return_Value", DbType.Int32, 4, ParameterDirection.ReturnValue, True, 0, 0, String.Empty, DataRowVersion.Default, Nothing)
 
                 .AddInParameter(cmd, "DBUserAccountID", DbType.Int32, DBUserAccountID)
                 .AddInParameter(cmd, "JobId", DbType.Int32, JobId)
@@ -116,7 +116,7 @@ Public Class DBUserAccounts
             Else
                 DatabaseManager.SQLServer.ExecuteNonQuery(cmd, CType(trn, DbTransaction))
             End If
-            If CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, "@Return_Value")) = -100 Then
+            If CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, "@Return_Value")) = k_ItemInUse Then
                 MsgBox("DBUserAccount is still being used.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information, "Can't delete DBUserAccount")
                 Throw New DataException("DBUserAccount is still being used.")
             ElseIf CInt(DatabaseManager.SQLServer.GetParameterValue(cmd, "@Return_Value")) <> 0 Then

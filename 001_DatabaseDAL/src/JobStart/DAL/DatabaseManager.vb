@@ -111,7 +111,6 @@ Public Class DatabaseManager
 
         If LocationString.ToLower <> NewLocationString.ToLower Then
             ' Update the string if needed
-            Ret = String.Empty
             Ret = Join(DBPartsString, ";")
 
             Dim databaseConfiguration As System.Configuration.Configuration = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)

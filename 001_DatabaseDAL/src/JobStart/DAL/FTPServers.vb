@@ -16,7 +16,7 @@ Public Class FTPServers
     ''' </summary>
     Private Shared Sub AddFTPServerParameters(ByVal cmd As DbCommand, ByVal FTPServerID As Int32, ByVal AppId As Int32, ByVal ServerId As Int32, ByVal FTPHostCommonName As String, ByVal FTPHostFullName As String, ByVal FTPHostSuffix As String, ByVal FTPUserName As String, ByVal FTPSecurity_1 As Byte(), ByVal FTPSecurity_2 As Byte(), ByVal FTPSecurity_3 As Byte(), ByVal FTPSecurity_4 As Int32, ByVal FTPLocationSubDirectory As String)
         With DatabaseManager.SQLServer
-            .AddParameter(cmd, k_prm_ReturnValue, DbType.Int32, 4, ParameterDirection.ReturnValue, True, CType(0, Byte), CType(0, Byte), String.Empty, DataRowVersion.Default, Nothing)
+            .AddParameter(cmd, k_prm_ReturnValue, DbType.Int32, 4, ParameterDirection.ReturnValue, True, 0, 0, String.Empty, DataRowVersion.Default, Nothing)
 
             .AddInParameter(cmd, k_fld_FTPFTPServerId, DbType.Int32, FTPServerID)
             .AddInParameter(cmd, k_fld_FTPAppId, DbType.Int32, AppId)
@@ -79,7 +79,7 @@ Public Class FTPServers
 
             Dim cmd As DbCommand = DatabaseManager.SQLServer.GetStoredProcCommand(k_up_tblFTPServers_delete)
             With DatabaseManager.SQLServer
-                .AddParameter(cmd, k_prm_ReturnValue, DbType.Int32, 4, ParameterDirection.ReturnValue, True, CType(0, Byte), CType(0, Byte), String.Empty, DataRowVersion.Default, Nothing)
+                .AddParameter(cmd, k_prm_ReturnValue, DbType.Int32, 4, ParameterDirection.ReturnValue, True, 0, 0, String.Empty, DataRowVersion.Default, Nothing)
                 .AddInParameter(cmd, k_fld_FTPFTPServerId, DbType.Int32, FTPServerID)
                 .AddOutParameter(cmd, k_prm_ErrorMessage, DbType.String, 1000)
             End With

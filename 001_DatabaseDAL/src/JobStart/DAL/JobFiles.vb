@@ -32,7 +32,7 @@ Public Class JobFiles
     Private Shared Function ExecuteWrite(ByVal trn As IDbTransaction, ByVal StoredProcedureName As String, ByVal JobId As Int32, ByVal ServerId As Int32, ByVal DatabaseId As Int32, ByVal FileId As Int32, ByVal FTPServerId As Int32, ByRef cmd As DbCommand) As Integer
         cmd = JobFileCommand(StoredProcedureName, JobId, ServerId, DatabaseId, FileId, FTPServerId)
         With DatabaseManager.SQLServer
-            .AddParameter(cmd, k_prm_ReturnValue, DbType.Int32, 4, ParameterDirection.ReturnValue, True, CType(0, Byte), CType(0, Byte), String.Empty, DataRowVersion.Default, Nothing)
+            .AddParameter(cmd, k_prm_ReturnValue, DbType.Int32, 4, ParameterDirection.ReturnValue, True, 0, 0, String.Empty, DataRowVersion.Default, Nothing)
             .AddOutParameter(cmd, k_prm_ErrorMessage, DbType.String, 1000)
             DBHelper.ExecuteNonQuery(cmd, trn)
             Return CInt(.GetParameterValue(cmd, k_prm_ReturnValue))

@@ -23,12 +23,6 @@ Namespace JobStart.DAL
         End Sub
 
         Private _DataReader As IDataReader
-        ''' <summary>
-        ''' Only holds the ordinal from the last lookup by name. Each name overload overwrites it
-        ''' and then reads it back straight away, so two threads sharing one instance can interleave
-        ''' here.
-        ''' </summary>
-        Private _Index As Integer = -1
 
         Friend Overloads Function GetString( _
             ByVal i As Integer _
@@ -48,8 +42,7 @@ Namespace JobStart.DAL
 
             ' The name overloads all resolve the ordinal through GetOrdinal and then use the
             ' positional overload, so they get the same null handling.
-            _Index = GetOrdinal(Name)
-            Return GetString(_Index)
+            Return GetString(GetOrdinal(Name))
 
         End Function
 
@@ -70,8 +63,7 @@ Namespace JobStart.DAL
            ByVal Name As String _
            ) As Object
 
-            _Index = GetOrdinal(Name)
-            Return GetValue(_Index)
+            Return GetValue(GetOrdinal(Name))
 
         End Function
 
@@ -91,8 +83,7 @@ Namespace JobStart.DAL
            ByVal Name As String _
            ) As Integer
 
-            _Index = GetOrdinal(Name)
-            Return GetInt32(_Index)
+            Return GetInt32(GetOrdinal(Name))
 
         End Function
 
@@ -112,8 +103,7 @@ Namespace JobStart.DAL
            ByVal Name As String _
            ) As Double
 
-            _Index = GetOrdinal(Name)
-            Return GetDouble(_Index)
+            Return GetDouble(GetOrdinal(Name))
 
         End Function
 
@@ -133,8 +123,7 @@ Namespace JobStart.DAL
            ByVal Name As String _
            ) As System.Guid
 
-            _Index = GetOrdinal(Name)
-            Return GetGuid(_Index)
+            Return GetGuid(GetOrdinal(Name))
 
         End Function
 
@@ -154,8 +143,7 @@ Namespace JobStart.DAL
            ByVal Name As String _
            ) As Boolean
 
-            _Index = GetOrdinal(Name)
-            Return GetBoolean(_Index)
+            Return GetBoolean(GetOrdinal(Name))
 
         End Function
 
@@ -175,8 +163,7 @@ Namespace JobStart.DAL
            ByVal Name As String _
            ) As Byte
 
-            _Index = GetOrdinal(Name)
-            Return GetByte(_Index)
+            Return GetByte(GetOrdinal(Name))
 
         End Function
 
@@ -207,8 +194,7 @@ Namespace JobStart.DAL
            ByVal length As Integer _
            ) As Long
 
-            _Index = GetOrdinal(Name)
-            Return GetBytes(_Index, fieldOffset, buffer, _
+            Return GetBytes(GetOrdinal(Name), fieldOffset, buffer, _
                 bufferoffset, length)
 
         End Function
@@ -229,8 +215,7 @@ Namespace JobStart.DAL
            ByVal Name As String _
            ) As Char
 
-            _Index = GetOrdinal(Name)
-            Return GetChar(_Index)
+            Return GetChar(GetOrdinal(Name))
 
         End Function
 
@@ -259,8 +244,7 @@ Namespace JobStart.DAL
            ByVal length As Integer _
            ) As Long
 
-            _Index = GetOrdinal(Name)
-            Return GetChars(_Index, fieldoffset, buffer, _
+            Return GetChars(GetOrdinal(Name), fieldoffset, buffer, _
                 bufferoffset, length)
 
         End Function
@@ -281,8 +265,7 @@ Namespace JobStart.DAL
            ByVal Name As String _
            ) As IDataReader
 
-            _Index = GetOrdinal(Name)
-            Return GetData(_Index)
+            Return GetData(GetOrdinal(Name))
 
         End Function
 
@@ -298,8 +281,7 @@ Namespace JobStart.DAL
            ByVal Name As String _
            ) As String
 
-            _Index = GetOrdinal(Name)
-            Return GetDataTypeName(_Index)
+            Return GetDataTypeName(GetOrdinal(Name))
 
         End Function
 
@@ -308,9 +290,10 @@ Namespace JobStart.DAL
             ) As DateTime Implements IDataRecord.GetDateTime
 
             If _DataReader.IsDBNull(i) Then
-                ' A null date comes back as 1 February 0001, not DateTime.MinValue (1 January
-                ' 0001). A caller that compares against MinValue will not recognise it as null.
-                Return #2/1/0001#
+                ' A null date comes back as k_Empty_Date (1 February 0001), not DateTime.MinValue
+                ' (1 January 0001). A caller that compares against MinValue will not recognise it as
+                ' null.
+                Return k_Empty_Date
             Else
                 Return _DataReader.GetDateTime(i)
             End If
@@ -321,8 +304,7 @@ Namespace JobStart.DAL
            ByVal Name As String _
            ) As DateTime
 
-            _Index = GetOrdinal(Name)
-            Return GetDateTime(_Index)
+            Return GetDateTime(GetOrdinal(Name))
 
         End Function
 
@@ -343,8 +325,7 @@ Namespace JobStart.DAL
            ByVal Name As String _
            ) As Decimal
 
-            _Index = GetOrdinal(Name)
-            Return GetDecimal(_Index)
+            Return GetDecimal(GetOrdinal(Name))
 
         End Function
 
@@ -360,8 +341,7 @@ Namespace JobStart.DAL
            ByVal Name As String _
            ) As [Type]
 
-            _Index = GetOrdinal(Name)
-            Return GetFieldType(_Index)
+            Return GetFieldType(GetOrdinal(Name))
 
         End Function
 
@@ -381,8 +361,7 @@ Namespace JobStart.DAL
            ByVal Name As String _
            ) As Single
 
-            _Index = GetOrdinal(Name)
-            Return GetFloat(_Index)
+            Return GetFloat(GetOrdinal(Name))
 
         End Function
 
@@ -402,8 +381,7 @@ Namespace JobStart.DAL
            ByVal Name As String _
            ) As Short
 
-            _Index = GetOrdinal(Name)
-            Return GetInt16(_Index)
+            Return GetInt16(GetOrdinal(Name))
 
         End Function
 
@@ -423,8 +401,7 @@ Namespace JobStart.DAL
            ByVal Name As String _
            ) As Long
 
-            _Index = GetOrdinal(Name)
-            Return GetInt64(_Index)
+            Return GetInt64(GetOrdinal(Name))
 
         End Function
 
@@ -485,8 +462,7 @@ Namespace JobStart.DAL
            ByVal Name As String _
            ) As Boolean
 
-            _Index = GetOrdinal(Name)
-            Return IsDBNull(_Index)
+            Return IsDBNull(GetOrdinal(Name))
 
         End Function
 
@@ -590,7 +566,7 @@ Namespace JobStart.DAL
                     ' Each column name is followed by CR LF, so a reader with columns Id and Name
                     ' adds "Id" CR LF "Name" CR LF after the heading.
                     sb.Append(_DataReader.GetName(i))
-                    sb.Append(Chr(13) & Chr(10))
+                    sb.Append(vbCrLf)
                 Next
 
                 Return sb.ToString
