@@ -1,4 +1,3 @@
-Imports JobStart_BAL.JobStart.BusinessEntities
 Imports JobStart_BAL.JobStart.BLC
 Imports System.ComponentModel
 Imports Database_DAL.JobStart.DAL
@@ -274,7 +273,6 @@ Public Class DBUserAccountDisplay
     ''' </summary>
     Public Sub Load()
         Dim rdr As IDataReader = Nothing
-        rdr = Nothing
         Try
             rdr = _DalDBUserAccountDisplay.GetDataReader()
             If rdr.Read() Then

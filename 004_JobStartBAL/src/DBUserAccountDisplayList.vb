@@ -38,10 +38,8 @@ Public Class DBUserAccountDisplayList
 	''' Collection.Add throw, which Load catches, leaving only the rows read so far.
 	''' </summary>
 	Protected Sub PopulateList(ByVal oRdr As IDataReader)
-		Dim RowCount As Integer
 		Clear()
 		Do While oRdr.Read
-			RowCount = RowCount + 1
 			Dim oDBUserAccountDisplay As New DBUserAccountDisplay
 			PopulateRow(oDBUserAccountDisplay, oRdr)
 			With oDBUserAccountDisplay
@@ -57,7 +55,6 @@ Public Class DBUserAccountDisplayList
 	''' </summary>
 	Public Sub Load()
 		Dim oRdr As IDataReader = Nothing
-		oRdr = Nothing
 		Try
 			oRdr = _DalDBUserAccountDisplay.GetDataReader()
 			PopulateList(oRdr)

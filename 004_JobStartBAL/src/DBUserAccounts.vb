@@ -1,4 +1,3 @@
-Imports JobStart_BAL.JobStart.BusinessEntities
 Imports JobStart_BAL.JobStart.BLC
 Imports System.ComponentModel
 Imports Database_DAL.JobStart.DAL
@@ -296,7 +295,6 @@ Public Class DBUserAccount
     ''' </summary>
     Public Sub Load(ByVal ID As Int32, ByVal JobID As Int32, ByVal ServerID As Int32, ByVal DatabaseID As Int32)
         Dim rdr As IDataReader = Nothing
-        rdr = Nothing
         Try
             rdr = _DalDBUserAccount.GetDataReader(ID, JobID, ServerID, DatabaseID)
             If rdr.Read() Then
@@ -367,9 +365,7 @@ Public Class DBUserAccountList
 	Protected Sub PopulateList(ByVal oRdr As IDataReader)
 		Me.Clear()
 		Dim oDBUserAccount As DBUserAccount 'This will point to our object
-		Dim intCount As Integer
 		While oRdr.Read
-			intCount = intCount + 1
 			'Create a new object to store data
 			oDBUserAccount = New DBUserAccount()
 			PopulateRow(oDBUserAccount, oRdr)
@@ -392,7 +388,6 @@ Public Class DBUserAccountList
 	''' </summary>
 	Public Sub Load()
 		Dim rdr As IDataReader = Nothing
-		rdr = Nothing
 		Try
 			rdr = _DalDBUserAccount.GetDataReader()
 			PopulateList(rdr)
@@ -407,7 +402,6 @@ Public Class DBUserAccountList
 
     Public Sub Load(ByVal WhereClause As String)
 		Dim rdr As IDataReader = Nothing
-		rdr = Nothing
 		Try
 			rdr = _DalDBUserAccount.GetDataReader(WhereClause)
 			PopulateList(rdr)
@@ -422,7 +416,6 @@ Public Class DBUserAccountList
 
 	Public Sub Load(ByVal DBUserAccountId As Int32, ByVal JobId As Int32, ByVal ServerId As Int32, ByVal DatabaseId As Int32)
 		Dim rdr As IDataReader = Nothing
-		rdr = Nothing
 		Try
 			rdr = _DalDBUserAccount.GetDataReader(DBUserAccountId, JobId, ServerId, DatabaseId)
 			PopulateList(rdr)

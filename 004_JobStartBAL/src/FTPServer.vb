@@ -355,7 +355,6 @@ Public Class FTPServer
 
 	Public Sub Load(ByVal FTPServerID As Integer)
 		Dim Rdr As IDataReader = Nothing
-		Rdr = Nothing
 		Try
 			Rdr = _DalFTPServer.GetDataReader(FTPServerID)
 			' With no matching row, the fields and the IsNew flag keep their current values.

@@ -63,11 +63,9 @@ Public Class FTPServerList
         ' Clearing here rather than in Load means a failed GetDataReader leaves the previous
         ' contents in place. A failure part way through reading leaves only the rows read so far.
         Clear()
-        Dim lCount As Int32 = 0
         Dim oFTPSrvr As FTPServer
         While oRdr.Read()
             'Creating a new instance of the FTPServer class'
-            lCount += 1
             ' Each row gets a fresh object, and the Add below uses its ID as the key, so two rows
             ' with the same ID make the load fail at the second one.
             oFTPSrvr = New FTPServer
@@ -91,7 +89,6 @@ Public Class FTPServerList
     ''' <remarks></remarks>
     Public Sub Load()
         Dim oRdr As System.Data.IDataReader = Nothing
-        oRdr = Nothing
         ' Any error is shown in a message box and swallowed. Callers get no exception and must
         ' check Count to see what loaded.
         Try
@@ -120,7 +117,6 @@ Public Class FTPServerList
         ' This replaces the whole list with the rows returned for this ID. With no match the list
         ' ends up empty and a Reset is still raised.
         Dim oRdr As System.Data.IDataReader = Nothing
-        oRdr = Nothing
         Try
             'Create a new instance of the Database DAL JobStart FTPservers class'
             oRdr = _DalFTPServer.GetDataReader(FTPServerId)
@@ -257,31 +253,31 @@ Public Class FTPServerList
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function AddNew() As Object Implements System.ComponentModel.IBindingList.AddNew
-        'Defining the odjApplication and ExistingApp as instances of the FTPserver class and checking to see if an ID can be found.
-        Dim odjApplication As New FTPServer
-        Dim ExistingApp As FTPServer
+        'Defining the OldFTPServer and NewFTPServer as instances of the FTPserver class and checking to see if an ID can be found.
+        Dim OldFTPServer As New FTPServer
+        Dim NewFTPServer As FTPServer
         'Taking the last object inside the list, when there is one.
         If _FTPServerList.Count > 0 Then
-            odjApplication = _FTPServerList(_FTPServerList.Count)
+            OldFTPServer = _FTPServerList(_FTPServerList.Count)
             'Checking to see if the ID is below 0.
-            If odjApplication.FTPServerID < 0 Then
+            If OldFTPServer.FTPServerID < 0 Then
                 ' If the last item has a negative ID, as given by AddNew, it is dropped before
                 ' another is added, so at most one such item sits at the end.
-                _FTPServerList.Remove(k_KEY & odjApplication.FTPServerID)
+                _FTPServerList.Remove(k_KEY & OldFTPServer.FTPServerID)
             End If
         End If
-        ExistingApp = New FTPServer
+        NewFTPServer = New FTPServer
         'Defines the new ID to be imediatly one less than the one found and then will be available in the database.
         _NewID -= 1
-        ExistingApp._FTPServerID = _NewID
+        NewFTPServer._FTPServerID = _NewID
         'Add it back in the list'
-        _FTPServerList.Add(ExistingApp, k_KEY & ExistingApp.FTPServerID)
+        _FTPServerList.Add(NewFTPServer, k_KEY & NewFTPServer.FTPServerID)
         If Me.IsSingleItemList And _FTPServerList.Count > 1 Then
             _FTPServerList.Remove(1)
         End If
         'Defining the ListChanged Event
         RaiseEvent ListChanged(Me, New System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.ItemAdded, _FTPServerList.Count - 1))
-        Return ExistingApp
+        Return NewFTPServer
     End Function
     ''' <summary>
     ''' Finds the specific index that is required inside the list.

@@ -239,7 +239,6 @@ Public Class JobFile
     ''' <remarks></remarks>
     Public Sub Load(ByVal JobID As Integer, ByVal ServerID As Integer, ByVal DatabaseID As Integer, ByVal FileId As Integer, ByVal FTPServerId As Integer)
         Dim oRdr As System.Data.IDataReader = Nothing
-        oRdr = Nothing
         Try
             'Providing an instance of the DAL and passing on the ID to call upon.'
             'One actual item.'
@@ -249,9 +248,9 @@ Public Class JobFile
             ' stays as it was.
             If oRdr.Read Then
                 'Setting tghe fields that are assoicated to the form.'
-                Me._JobId = CType(oRdr.GetInt32(0), Integer)
-                Me._ServerID = CType(oRdr.GetInt32(1), Integer)
-                Me._DatabaseId = CType(oRdr.GetInt32(2), Integer)
+                Me._JobId = oRdr.GetInt32(0)
+                Me._ServerID = oRdr.GetInt32(1)
+                Me._DatabaseId = oRdr.GetInt32(2)
                 ' Columns 3 and 4 go through GetValue and CType, so any value convertible to
                 ' Integer is accepted. A value that cannot be converted ends the load in the Catch,
                 ' and the fields already set keep their new values, but IsNew is only cleared

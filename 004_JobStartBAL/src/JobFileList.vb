@@ -33,12 +33,9 @@ Public Class JobFileList
     ''' two rows with the same JobId stop the load there.
     ''' </summary>
     Protected Sub PopulateList(ByVal oRdr As IDataReader)
-        Dim i As Integer
-
         Clear()
 
         While oRdr.Read()
-            i = i + 1
             Dim nJobFile As New JobFile
             PopulateRow(nJobFile, oRdr)
 
@@ -59,7 +56,6 @@ Public Class JobFileList
 
     Public Overloads Sub Load()
         Dim oRdr As IDataReader = Nothing
-        oRdr = Nothing
         Try
             oRdr = _DalJobFile.GetDataReader()
             PopulateList(oRdr)
@@ -84,7 +80,6 @@ Public Class JobFileList
                               ByVal FTPServerId As Integer)
 
         Dim oRdr As IDataReader = Nothing
-        oRdr = Nothing
         Try
             oRdr = _DalJobFile.GetDataReader(JobId, ServerId, DatabaseId, FileId, FTPServerId)
             PopulateList(oRdr)
@@ -195,10 +190,10 @@ Public Class JobFileList
     ''' </summary>
     Public Function IndexOf(ByVal value As Object) As Integer Implements System.Collections.IList.IndexOf
         Dim i As Integer
-        Dim Jp As JobFile
-        For Each Jp In _JobFileList
+        Dim oJobFile As JobFile
+        For Each oJobFile In _JobFileList
             i += 1
-            If Jp.Equals(CType(value, JobFile)) Then
+            If oJobFile.Equals(CType(value, JobFile)) Then
                 Return i - 1
             End If
         Next
@@ -253,10 +248,10 @@ Public Class JobFileList
     ''' Count does not drop, and bound controls are told it moved there.
     ''' </summary>
     Public Sub RemoveAt(ByVal index As Integer) Implements System.Collections.IList.RemoveAt
-        Dim Jp As JobFile = _JobFileList.Item(index + 1)
-        Jp.IsRemoved = True
+        Dim oJobFile As JobFile = _JobFileList.Item(index + 1)
+        oJobFile.IsRemoved = True
         _JobFileList.Remove(index + 1)
-        _JobFileList.Add(Jp, k_KEY & Jp.JobId)
+        _JobFileList.Add(oJobFile, k_KEY & oJobFile.JobId)
         RaiseEvent ListChanged(Me, New ListChangedEventArgs(ListChangedType.ItemMoved, _JobFileList.Count - 1, index))
     End Sub
 
