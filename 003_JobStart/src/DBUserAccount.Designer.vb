@@ -30,11 +30,11 @@ Partial Class DBUserAccount
         Me.lblJob = New System.Windows.Forms.Label
         Me.lblServer = New System.Windows.Forms.Label
         Me.lblDatabase = New System.Windows.Forms.Label
-        Me.ComboBox1 = New System.Windows.Forms.ComboBox
-        Me.ComboBox2 = New System.Windows.Forms.ComboBox
-        Me.ComboBox3 = New System.Windows.Forms.ComboBox
+        Me.cboJob = New System.Windows.Forms.ComboBox
+        Me.cboServer = New System.Windows.Forms.ComboBox
+        Me.cboDatabase = New System.Windows.Forms.ComboBox
         Me.Panel1 = New System.Windows.Forms.Panel
-        Me.TextBox2 = New System.Windows.Forms.TextBox
+        Me.txtDBAccountPassword = New System.Windows.Forms.TextBox
         Me.txtDBAccountName = New System.Windows.Forms.TextBox
         Me.lblDBAccountPassword = New System.Windows.Forms.Label
         Me.lblDBAccountName = New System.Windows.Forms.Label
@@ -125,33 +125,33 @@ Partial Class DBUserAccount
         Me.lblDatabase.Text = "Database"
         Me.lblDatabase.TextAlign = System.Drawing.ContentAlignment.MiddleRight
         '
-        'ComboBox1
+        'cboJob
         '
-        Me.ComboBox1.FormattingEnabled = True
-        Me.ComboBox1.Location = New System.Drawing.Point(188, 55)
-        Me.ComboBox1.Name = "ComboBox1"
-        Me.ComboBox1.Size = New System.Drawing.Size(144, 21)
-        Me.ComboBox1.TabIndex = 6
+        Me.cboJob.FormattingEnabled = True
+        Me.cboJob.Location = New System.Drawing.Point(188, 55)
+        Me.cboJob.Name = "cboJob"
+        Me.cboJob.Size = New System.Drawing.Size(144, 21)
+        Me.cboJob.TabIndex = 6
         '
-        'ComboBox2
+        'cboServer
         '
-        Me.ComboBox2.FormattingEnabled = True
-        Me.ComboBox2.Location = New System.Drawing.Point(188, 87)
-        Me.ComboBox2.Name = "ComboBox2"
-        Me.ComboBox2.Size = New System.Drawing.Size(144, 21)
-        Me.ComboBox2.TabIndex = 7
+        Me.cboServer.FormattingEnabled = True
+        Me.cboServer.Location = New System.Drawing.Point(188, 87)
+        Me.cboServer.Name = "cboServer"
+        Me.cboServer.Size = New System.Drawing.Size(144, 21)
+        Me.cboServer.TabIndex = 7
         '
-        'ComboBox3
+        'cboDatabase
         '
-        Me.ComboBox3.FormattingEnabled = True
-        Me.ComboBox3.Location = New System.Drawing.Point(188, 119)
-        Me.ComboBox3.Name = "ComboBox3"
-        Me.ComboBox3.Size = New System.Drawing.Size(144, 21)
-        Me.ComboBox3.TabIndex = 8
+        Me.cboDatabase.FormattingEnabled = True
+        Me.cboDatabase.Location = New System.Drawing.Point(188, 119)
+        Me.cboDatabase.Name = "cboDatabase"
+        Me.cboDatabase.Size = New System.Drawing.Size(144, 21)
+        Me.cboDatabase.TabIndex = 8
         '
         'Panel1
         '
-        Me.Panel1.Controls.Add(Me.TextBox2)
+        Me.Panel1.Controls.Add(Me.txtDBAccountPassword)
         Me.Panel1.Controls.Add(Me.txtDBAccountName)
         Me.Panel1.Controls.Add(Me.lblDBAccountPassword)
         Me.Panel1.Controls.Add(Me.lblDBAccountName)
@@ -160,12 +160,12 @@ Partial Class DBUserAccount
         Me.Panel1.Size = New System.Drawing.Size(408, 98)
         Me.Panel1.TabIndex = 9
         '
-        'TextBox2
+        'txtDBAccountPassword
         '
-        Me.TextBox2.Location = New System.Drawing.Point(176, 48)
-        Me.TextBox2.Name = "TextBox2"
-        Me.TextBox2.Size = New System.Drawing.Size(185, 20)
-        Me.TextBox2.TabIndex = 3
+        Me.txtDBAccountPassword.Location = New System.Drawing.Point(176, 48)
+        Me.txtDBAccountPassword.Name = "txtDBAccountPassword"
+        Me.txtDBAccountPassword.Size = New System.Drawing.Size(185, 20)
+        Me.txtDBAccountPassword.TabIndex = 3
         '
         'txtDBAccountName
         '
@@ -221,9 +221,9 @@ Partial Class DBUserAccount
         Me.Controls.Add(Me.btnUpdate)
         Me.Controls.Add(Me.btnInsert)
         Me.Controls.Add(Me.Panel1)
-        Me.Controls.Add(Me.ComboBox3)
-        Me.Controls.Add(Me.ComboBox2)
-        Me.Controls.Add(Me.ComboBox1)
+        Me.Controls.Add(Me.cboDatabase)
+        Me.Controls.Add(Me.cboServer)
+        Me.Controls.Add(Me.cboJob)
         Me.Controls.Add(Me.lblDatabase)
         Me.Controls.Add(Me.lblServer)
         Me.Controls.Add(Me.lblJob)
@@ -253,11 +253,11 @@ Partial Class DBUserAccount
     Friend WithEvents lblJob As System.Windows.Forms.Label
     Friend WithEvents lblServer As System.Windows.Forms.Label
     Friend WithEvents lblDatabase As System.Windows.Forms.Label
-    Friend WithEvents ComboBox1 As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboBox2 As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboBox3 As System.Windows.Forms.ComboBox
+    Friend WithEvents cboJob As System.Windows.Forms.ComboBox
+    Friend WithEvents cboServer As System.Windows.Forms.ComboBox
+    Friend WithEvents cboDatabase As System.Windows.Forms.ComboBox
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
-    Friend WithEvents TextBox2 As System.Windows.Forms.TextBox
+    Friend WithEvents txtDBAccountPassword As System.Windows.Forms.TextBox
     Friend WithEvents txtDBAccountName As System.Windows.Forms.TextBox
     Friend WithEvents lblDBAccountPassword As System.Windows.Forms.Label
     Friend WithEvents lblDBAccountName As System.Windows.Forms.Label

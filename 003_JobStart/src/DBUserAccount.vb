@@ -1,14 +1,14 @@
 Public Class DBUserAccount
     Public dbuserAccount As New JobStart_BAL.DBUserAccount
     Public DBUserAccountList As New JobStart_BAL.DBUserAccountList
-    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInsert.Click
+    Private Sub btnInsert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInsert.Click
         DialogResult = Windows.Forms.DialogResult.OK
         dbuserAccount.DBUserAccountID = CInt(Val(cboDBUserAccount.Text))
-        dbuserAccount.JobId = CInt(Val(ComboBox1.Text))
-        dbuserAccount.ServerId = CInt(Val(ComboBox2.Text))
-        dbuserAccount.DatabaseId = CInt(Val(ComboBox3.Text))
+        dbuserAccount.JobId = CInt(Val(cboJob.Text))
+        dbuserAccount.ServerId = CInt(Val(cboServer.Text))
+        dbuserAccount.DatabaseId = CInt(Val(cboDatabase.Text))
         dbuserAccount.DBAccountName = txtDBAccountName.Text
-        Dim Password As New BusAppsClasses.Security.Encyrption With {.TextToEncrypt = TextBox2.Text}
+        Dim Password As New BusAppsClasses.Security.Encyrption With {.TextToEncrypt = txtDBAccountPassword.Text}
         dbuserAccount.Security_1 = Password.Encrypt
         dbuserAccount.Security_2 = Password.Key.Key
         dbuserAccount.Security_3 = Password.Key.IV
@@ -17,7 +17,7 @@ Public Class DBUserAccount
         Me.Close()
     End Sub
 
-    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub

@@ -14,9 +14,7 @@ Public Class DBUserAccountDisplay
         Secure.Key.Key = TheKey
         Secure.Key.IV = TheIV
 
-        Dim SecuredField As Byte()
-        SecuredField = Secure.Encrypt()
-        Return SecuredField
+        Return Secure.Encrypt()
     End Function
 
     Private Sub btnInsert_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnInsert.Click

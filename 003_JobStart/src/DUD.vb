@@ -63,10 +63,9 @@ Public Class DUD
         db = Nothing
         Try
             ' If connecting fails, the message box is shown and db stays Nothing.
-            db = ConnectToDb("JobStartServerUser")
+            db = ConnectToDb(k_JobStartServerUser)
         Catch ex As Exception
             MsgBox("Unable to connect to Job_Start database." & vbNewLine & "Advise software author. Error number 10.", MsgBoxStyle.OkOnly + MsgBoxStyle.Information, "Job_Start database connection error")
-        Finally
         End Try
         ' With no connection the dialog still opens, but the grid stays empty.
         If db Is Nothing Then Exit Sub

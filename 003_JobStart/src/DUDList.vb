@@ -44,9 +44,7 @@ Public Class DUDList
     End Property
 
     Public Sub PopulateList(ByVal oRdr As IDataReader)
-        Dim iRecordCount As Integer
 		While oRdr.Read
-			iRecordCount = iRecordCount + 1
             Dim DBUserAccountDisplay As New JobStart_BAL.DBUserAccountDisplay
             PopulateRow(DBUserAccountDisplay, oRdr)
             With DBUserAccountDisplay

@@ -6,9 +6,7 @@ Module GlobalFunctions
     ''' ConStrName names a connection string entry in the application configuration.
     ''' </summary>
     Public Function ConnectToDb(ByVal ConStrName As String) As Database
-        Dim db As Database
-        db = DatabaseFactory.CreateDatabase(ConStrName)
-        Return db
+        Return DatabaseFactory.CreateDatabase(ConStrName)
 
     End Function
     ''' <summary>

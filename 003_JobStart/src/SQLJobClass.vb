@@ -20,8 +20,7 @@ Public Class SQLJobClass
     Public Event SetCursor As CursorDelg  ' used to reset the cursor from hourglass, eg when run form unloaded by user mid-process
 
     ''' <summary>
-    ''' Status codes passed to SuccessStatus. CheckLastRunStatus returns the same numbers (1, 0, -2)
-    ''' as plain integers, so these values must stay in step with it.
+    ''' Status codes passed to SuccessStatus. CheckLastRunStatus returns them too.
     ''' </summary>
     Private JOB_STILL_RUNNING As Short = -1
     Private JOB_SUCCESSFUL As Short = 1
@@ -75,12 +74,10 @@ Public Class SQLJobClass
                 ' sp_help_job's result set. Value 1 in column 25 is taken as running, column 7 is
                 ' shown as the message and column 2 as the title.
                 If CType(dr.GetValue(25), Integer) = 1 Then
-                    MsgBox(dr.GetValue(7), CType(MsgBoxStyle.DefaultButton2, _
-                                                 MsgBoxStyle), dr.GetValue(2))
+                    MsgBox(dr.GetValue(7), MsgBoxStyle.DefaultButton2, dr.GetValue(2))
                     JobRunning = True
                 Else
-                    MsgBox(dr.GetValue(7), CType(MsgBoxStyle.DefaultButton2, _
-                                                 MsgBoxStyle), dr.GetValue(2))
+                    MsgBox(dr.GetValue(7), MsgBoxStyle.DefaultButton2, dr.GetValue(2))
                 End If
             End While
             dr.Close()
@@ -184,9 +181,9 @@ Public Class SQLJobClass
         Dim dr As SqlDataReader
 
         Dim Application, Server, Database, JobName, Account, sPass As String
-        ' Starting at -1 means a tick that finds the job still executing, or fails in the catch
-        ' below, reports JOB_STILL_RUNNING while the timer keeps ticking.
-        Dim Status As Integer = -1
+        ' Starting at JOB_STILL_RUNNING means a tick that finds the job still executing, or fails
+        ' in the catch below, reports it while the timer keeps ticking.
+        Dim Status As Integer = JOB_STILL_RUNNING
         Dim Password As Encyrption = New Encyrption()
 
         ' The tick has none of SqlServerJobControl's arguments, so it reads the current job's
@@ -325,7 +322,6 @@ Public Class SQLJobClass
 
         Try
             dr = cmd.ExecuteReader()
-            CurrentTime = Nothing
 
             If dr.Read() Then
                 currDate = dr.GetDateTime(0)
@@ -369,10 +365,10 @@ Public Class SQLJobClass
                     If Not IsDBNull(dr.GetValue(8)) Then
                         If CType(dr.GetValue(8), Integer) <> 1 Then
                             ' status of 1 indicates job ran successfully
-                            CheckLastRunStatus = 0
+                            CheckLastRunStatus = JOB_FAILED
                         Else
                             ' only do the update if the job has completed successfully
-                            CheckLastRunStatus = 1
+                            CheckLastRunStatus = JOB_SUCCESSFUL
 
                             ' get job duration and save to registry
                             ' RUN_DURATION : A value representing the time at which the job was completed.
@@ -404,18 +400,18 @@ Public Class SQLJobClass
                                 Start = Start + 1
                             Next
 
-                            Dim MyString As String = Space(6)
+                            Dim PaddedDuration As String = Space(6)
 
                             For i = 0 To 5
-                                Mid(MyString, i + 1, 1) = Ch(i)
+                                Mid(PaddedDuration, i + 1, 1) = Ch(i)
                             Next
 
-                            regKey.SetValue("SqlJobDuration", MyString)
+                            regKey.SetValue("SqlJobDuration", PaddedDuration)
                             regKey.Close()
 
                         End If
                     Else
-                        CheckLastRunStatus = -2 ' the last step isn't ready?
+                        CheckLastRunStatus = JOB_STATUS_UNDETERMINED ' the last step isn't ready?
                     End If
                 End If
 

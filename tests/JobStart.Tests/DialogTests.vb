@@ -117,11 +117,11 @@ Public Class DialogTests
             ' The dialog shows the fourth account's password.
             Assert.Equal("WrongPass1", dialog.txtDBAccountName.Text)
             dialog.cboDBUserAccount.Text = "13"
-            dialog.ComboBox1.Text = "1"
-            dialog.ComboBox2.Text = "1"
-            dialog.ComboBox3.Text = "1"
+            dialog.cboJob.Text = "1"
+            dialog.cboServer.Text = "1"
+            dialog.cboDatabase.Text = "1"
             dialog.txtDBAccountName.Text = "operator"
-            dialog.TextBox2.Text = "0perat0r"
+            dialog.txtDBAccountPassword.Text = "0perat0r"
             dialog.btnInsert.PerformClick()
             Assert.Empty(boxes.Titles)
         End Using
@@ -141,11 +141,11 @@ Public Class DialogTests
                     If dialog Is Nothing Then Exit Sub
                     entry.Stop()
                     dialog.cboDBUserAccount.Text = "15"
-                    dialog.ComboBox1.Text = "2"
-                    dialog.ComboBox2.Text = "1"
-                    dialog.ComboBox3.Text = "1"
+                    dialog.cboJob.Text = "2"
+                    dialog.cboServer.Text = "1"
+                    dialog.cboDatabase.Text = "1"
                     dialog.txtDBAccountName.Text = "loader"
-                    dialog.TextBox2.Text = "Load#2024"
+                    dialog.txtDBAccountPassword.Text = "Load#2024"
                     dialog.btnInsert.PerformClick()
                 End Sub
             form.Show()
