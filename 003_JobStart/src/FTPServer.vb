@@ -78,7 +78,7 @@ Public Class FTPServer
                     CType(FTPServerList.Item(i), JobStart_BAL.FTPServer).IsNew = False
                     CType(FTPServerList.Item(i), JobStart_BAL.FTPServer).IsDirty = False
                 End If
-                dgvFTPServer.CurrentRow.Selected = True
+                If Not dgvFTPServer.CurrentRow Is Nothing Then dgvFTPServer.CurrentRow.Selected = True
                 If NewRecs = 1 Then
                     dgvFTPServer.FindForm.Text = "1 new row inserted. "
                 ElseIf NewRecs > 1 Then
@@ -148,7 +148,7 @@ Public Class FTPServer
                     CType(FTPServerList.Item(i), JobStart_BAL.FTPServer).IsNew = False
                     CType(FTPServerList.Item(i), JobStart_BAL.FTPServer).IsDirty = False
                 End If
-                dgvFTPServer.CurrentRow.Selected = True
+                If Not dgvFTPServer.CurrentRow Is Nothing Then dgvFTPServer.CurrentRow.Selected = True
                 dgvFTPServer.FindForm.Text = "new row inserted"
                 If NewRecs = 1 Then
                     dgvFTPServer.FindForm.Text = "1 new row inserted. "

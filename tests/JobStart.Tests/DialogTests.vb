@@ -24,6 +24,8 @@ Public Class DialogTests
             added.FTPUserName = "bkuser"
             added.FTPUserPassword = "s3cret!"
             FindServer(dialog.FTPServerList, 1).FTPHostSuffix = "local"
+            ' As after Tab out of the last column: the grid has no current row.
+            dialog.dgvFTPServer.CurrentCell = Nothing
             dialog.btnUpdate.PerformClick()
             Assert.Equal("1 new row inserted. 1 row updated.", dialog.Text)
             Assert.Equal(2, dialog.FTPServerList.Count)
